@@ -15,7 +15,7 @@ Public Class CLS_AlphaNumericCodes
         ' carries left; e.g. "09" gives "0A".
         For i As Integer = claveActual.Length - 1 To 0 Step -1
             Dim entero As Integer = getEnteroDeCaracterClave36(claveActual(i)) + 1
-            If entero >= 35 Then
+            If entero > 35 Then
                 ' A carry out of the leftmost position adds a leading "1", so the code grows by
                 ' one character.
                 If i = 0 Then
