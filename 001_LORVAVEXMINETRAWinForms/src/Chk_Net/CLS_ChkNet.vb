@@ -1,0 +1,28 @@
+Imports System.IO
+Imports System.Text.RegularExpressions
+Imports LORVAVEX.EVRERA
+Imports LORVAVEX.EVRERA.DataAccess
+
+Namespace Chk_Net
+''' <summary>
+''' Verification of the program's tables.
+''' </summary>
+Public Class CLS_ChkNet
+
+    ''' <summary>
+    ''' Runs the schema script (Lorvavex.sql beside the program) through the system connection,
+    ''' one batch per GO line: what is missing is created and what exists is left.
+    ''' </summary>
+    Public Shared Sub ChkNetVerifyTables()
+        Try
+            Dim script As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Lorvavex.sql"))
+            For Each batch As String In Regex.Split(script, "^\s*GO\s*$", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
+                If batch.Trim() <> String.Empty Then SqlHelper.ExecuteNonQuery(batch, [GLOBAL].CONFIG.SystemConnectionString)
+            Next
+        Catch ex As Exception
+            Throw New Exception(String.Format("ChkNetVerifyTables: {0}", ex.Message))
+        End Try
+    End Sub
+
+End Class
+End Namespace
