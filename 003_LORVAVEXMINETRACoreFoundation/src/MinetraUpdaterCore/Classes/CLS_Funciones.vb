@@ -44,7 +44,7 @@ Namespace MinetraUpdaterCore.Classes
         Public Shared Function GetModule(ByVal installationPath As String, ByVal moduleName As String) As [Module]
             Dim dirModule As Object = New DirectoryInfo(installationPath)
             Dim filesExecModule() As FileInfo = dirModule.GetFiles("*.exe")
-            Dim mod_CHK As Object = New Business.VerifyModules.CheckUpdateProductsFile()
+            Dim mod_CHK As New Business.VerifyModules.CheckUpdateProductsFile()
             Dim item As Object = mod_CHK.GetProducts.Find(Function(x) x.Name.Equals(moduleName, StringComparison.OrdinalIgnoreCase))
             ' Builds the path from item.Name, so the casing stored in the product list is used,
             ' not moduleName's.
