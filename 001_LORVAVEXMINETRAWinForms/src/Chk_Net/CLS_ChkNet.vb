@@ -15,7 +15,7 @@ Public Class CLS_ChkNet
     ''' </summary>
     Public Shared Sub ChkNetVerifyTables()
         Try
-            Dim script As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Lorvavex.sql"))
+            Dim script As String = File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(CLS_ChkNet).Assembly.Location), "Lorvavex.sql"))
             For Each batch As String In Regex.Split(script, "^\s*GO\s*$", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
                 If batch.Trim() <> String.Empty Then SqlHelper.ExecuteNonQuery(batch, [GLOBAL].CONFIG.SystemConnectionString)
             Next
