@@ -9,26 +9,26 @@ Imports DevExpress.XtraBars.Ribbon
 Public Class MinetraMainMenuRibbonMDIForm
     Inherits RibbonForm
 
-    Friend WithEvents RibbonControl As New RibbonControl With {.Dock = DockStyle.Top}
-    Friend WithEvents RibbonStatusBar As New RibbonStatusBar With {.Dock = DockStyle.Bottom}
-    Friend WithEvents MainRibbonPage As New RibbonPage With {.Text = "Configuración"}
-    Friend WithEvents SecurityRibbonPageGroup As New RibbonPageGroup With {.Text = "Seguridad"}
-    Friend WithEvents ConfigurationRibbonPageGroup As New RibbonPageGroup With {.Text = "Configuración"}
-    Friend WithEvents blblForma As New BarStaticItem
-    Friend WithEvents ProgramMessageBarStaticItem As New BarStaticItem
-    Friend WithEvents PermisosGruposBarButtonItem As New BarButtonItem With {.Caption = "Permisos por grupo"}
-    Friend WithEvents PermisosPuestoBarButtonItem As New BarButtonItem With {.Caption = "Permisos por puesto"}
-    Friend WithEvents ProceduresBarButtonItem As New BarButtonItem With {.Caption = "Procedimientos"}
-    Friend WithEvents AccountingSystemBarButtonItem As New BarButtonItem With {.Caption = "Sistemas contables"}
-    Friend WithEvents NotificacionesBarButtonItem As New BarButtonItem With {.Caption = "Notificaciones"}
-    Friend WithEvents BarButtonItem6 As New BarButtonItem With {.Caption = "Menús"}
-    Friend WithEvents MenuVisualBarButtonItem As New BarButtonItem With {.Caption = "Menús visuales"}
-    Friend WithEvents AdminDashboardBarButtonItem As New BarButtonItem With {.Caption = "Administrar tableros"}
-    Friend WithEvents DesignDashboardBarButtonItem As New BarButtonItem With {.Caption = "Diseñar tableros"}
-    Friend WithEvents Integrador2BarButtonItem As New BarButtonItem With {.Caption = "Integrador"}
-    Friend WithEvents ConfScheduleBarButtonItem As New BarButtonItem With {.Caption = "Agenda"}
-    Friend WithEvents NewVirtualBookOracleBarButtonItem As New BarButtonItem With {.Caption = "Book virtual Oracle"}
-    Friend WithEvents ActualizarMenusProyectoBarButtonItem As New BarButtonItem With {.Caption = "Actualizar menús del proyecto"}
+    Protected Friend WithEvents RibbonControl As New RibbonControl With {.Dock = DockStyle.Top}
+    Protected Friend WithEvents RibbonStatusBar As New RibbonStatusBar With {.Dock = DockStyle.Bottom}
+    Protected Friend WithEvents MainRibbonPage As New RibbonPage With {.Text = "Configuración"}
+    Protected Friend WithEvents SecurityRibbonPageGroup As New RibbonPageGroup With {.Text = "Seguridad"}
+    Protected Friend WithEvents ConfigurationRibbonPageGroup As New RibbonPageGroup With {.Text = "Configuración"}
+    Protected Friend WithEvents blblForma As New BarStaticItem
+    Protected Friend WithEvents ProgramMessageBarStaticItem As New BarStaticItem
+    Protected Friend WithEvents PermisosGruposBarButtonItem As New BarButtonItem With {.Caption = "Permisos por grupo"}
+    Protected Friend WithEvents PermisosPuestoBarButtonItem As New BarButtonItem With {.Caption = "Permisos por puesto"}
+    Protected Friend WithEvents ProceduresBarButtonItem As New BarButtonItem With {.Caption = "Procedimientos"}
+    Protected Friend WithEvents AccountingSystemBarButtonItem As New BarButtonItem With {.Caption = "Sistemas contables"}
+    Protected Friend WithEvents NotificacionesBarButtonItem As New BarButtonItem With {.Caption = "Notificaciones"}
+    Protected Friend WithEvents BarButtonItem6 As New BarButtonItem With {.Caption = "Menús"}
+    Protected Friend WithEvents MenuVisualBarButtonItem As New BarButtonItem With {.Caption = "Menús visuales"}
+    Protected Friend WithEvents AdminDashboardBarButtonItem As New BarButtonItem With {.Caption = "Administrar tableros"}
+    Protected Friend WithEvents DesignDashboardBarButtonItem As New BarButtonItem With {.Caption = "Diseñar tableros"}
+    Protected Friend WithEvents Integrador2BarButtonItem As New BarButtonItem With {.Caption = "Integrador"}
+    Protected Friend WithEvents ConfScheduleBarButtonItem As New BarButtonItem With {.Caption = "Agenda"}
+    Protected Friend WithEvents NewVirtualBookOracleBarButtonItem As New BarButtonItem With {.Caption = "Book virtual Oracle"}
+    Protected Friend WithEvents ActualizarMenusProyectoBarButtonItem As New BarButtonItem With {.Caption = "Actualizar menús del proyecto"}
 
     ''' <summary>
     ''' False while an option runs, so other clicks are ignored.

@@ -65,7 +65,7 @@ Public Class BusinessTests
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Using watcher As New DialogWatcher
             Call New CLS_Backup().ExecuteBackUp(False)
-            Assert.StartsWith("Respaldo generado en", Assert.Single(watcher.Messages))
+            Assert.Empty(watcher.Messages)
         End Using
         Assert.True(New FileInfo(Assert.Single(Directory.GetFiles(folder))).Length > 0)
     End Sub

@@ -6,7 +6,8 @@ Imports LORVAVEX.EVRERA.DataAccess
 
 Namespace BusinessLayer
 ''' <summary>
-''' Backs the system database up to a dated file in a Backup folder under the current directory.
+''' Backs the system database up to a dated file in a Backup folder under the current directory;
+''' asked for (Ask), it asks first and says where, else it runs unattended.
 ''' </summary>
 Public Class CLS_Backup
 
@@ -19,7 +20,7 @@ Public Class CLS_Backup
             Directory.CreateDirectory(folder)
             Dim fileName As String = Path.Combine(folder, String.Format("{0}_{1:yyyyMMdd_HHmmss}.bak", [GLOBAL].CONFIG.DbSystem, DateTime.Now))
             SqlHelper.ExecuteNonQuery("BACKUP DATABASE [" & [GLOBAL].CONFIG.DbSystem & "] TO DISK = @file", [GLOBAL].CONFIG.SystemConnectionString, New SqlParameter("@file", fileName))
-            MessageBox.Show(String.Format("Respaldo generado en {0}", fileName), "Informacion", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If Ask Then MessageBox.Show(String.Format("Respaldo generado en {0}", fileName), "Informacion", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
             Throw New Exception(String.Format("ExecuteBackUp: {0}", ex.Message))
         End Try

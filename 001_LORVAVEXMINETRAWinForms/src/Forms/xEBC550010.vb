@@ -1,8 +1,6 @@
-Namespace eBook.Forms
 ''' <summary>
 ''' Screen xEBC550010: opens with the members its callers set.
 ''' </summary>
 Public Class xEBC550010
     Inherits Common.eBookGeneralRibbonForm
 End Class
-End Namespace

@@ -1,0 +1,27 @@
+Namespace My.Resources
+
+    ''' <summary>
+    ''' The project's own resources (My Project/Resources.resx).
+    ''' </summary>
+    <Global.Microsoft.VisualBasic.HideModuleName()>
+    Friend Module Resources
+
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If resourceMan Is Nothing Then
+                    resourceMan = New Global.System.Resources.ResourceManager("LORVAVEX.MINETRA.WinForms.Resources", GetType(Resources).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend ReadOnly Property AssemblyName() As String
+            Get
+                Return ResourceManager.GetString("AssemblyName")
+            End Get
+        End Property
+
+    End Module
+End Namespace
