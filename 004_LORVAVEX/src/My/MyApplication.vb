@@ -63,6 +63,7 @@ Namespace My
 
                     daConfig = New CLS_DATA(CONFIG.SystemConnectionString)
                     daConfig.SetDataAdapter_("SELECT * FROM dbMAESTRA WHERE 1 > 2")
+                    Configuracion.connectionString = CONFIG.SystemConnectionString
 
                     'Validar y autenticar usuario
                     If ((gUsuario Is Nothing OrElse gUsuario.Login.Trim() = "") AndAlso e.CommandLine.Count > 0) Then

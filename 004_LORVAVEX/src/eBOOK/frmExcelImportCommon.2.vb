@@ -232,14 +232,14 @@ Partial Public Class frmExcelImportCommon
                         lblNotice4.Text = ""
 
                         Try
-                            SqlHelper.ExecuteNonQuery(sql_aux, CONFIG.SystemConnectionString)
+                            contador = SqlHelper.ExecuteNonQuery(sql_aux, CONFIG.SystemConnectionString)
                         Catch ex As Exception
                             ' A failed batch sets contador to -1, which triggers the prompt below.
                             ' The remaining batches are still attempted unless the user cancels.
                             contador = -1
                         End Try
 
-                        FalloError = 1
+                        If contador < 0 Then FalloError = 1
                         If (contador < 0) AndAlso (FalloMostrado = 0) Then
                             Dim respuesta = MessageBox.Show("No se pudieron insertar unos datos del archivo Excel o DBF correspondientes a los renglones " & batchLow & "-" & batchHig _
                                 & "." & vbCrLf & "Para continuar  presione 'Si/Yes'" _
@@ -268,9 +268,13 @@ Partial Public Class frmExcelImportCommon
             ' total grid row count, not at the last selected row.
             If sql_aux.Length > 0 Then
                 batchHig = DataGrid1.DataSource.count()
-                contador = SqlHelper.ExecuteNonQuery(sql_aux, CONFIG.SystemConnectionString)
-                FalloError = 1
-                If FalloMostrado = 0 Then
+                Try
+                    contador = SqlHelper.ExecuteNonQuery(sql_aux, CONFIG.SystemConnectionString)
+                Catch ex As Exception
+                    contador = -1
+                End Try
+                If contador < 0 Then FalloError = 1
+                If (contador < 0) AndAlso (FalloMostrado = 0) Then
                     If MessageBox.Show("No se pudieron insertar unos datos del archivo Excel o DBF correspondientes a los renglones " & batchLow & "-" & batchHig _
                         & "." & vbCrLf & "Para intentar continuar con los siguientes renglones presione 'OK'" _
                         & vbCrLf & "Para cancelar el proceso presione 'Cancelar/Cancel'", _
@@ -318,7 +322,7 @@ Partial Public Class frmExcelImportCommon
                 aliasAttach.IdSec = cve_bloq
                 aliasAttach.ProgramSec = "dbCONF_BLOQ"
                 aliasAttach.AttachDate = Now
-                Dim fileBytes(fileInfo.Length) As Byte
+                Dim fileBytes(fileInfo.Length - 1) As Byte
                 fs.Read(fileBytes, 0, fs.Length)
                 fs.Close()
                 aliasAttach.FileData = fileBytes
@@ -386,11 +390,11 @@ Partial Public Class frmExcelImportCommon
         lblNotice1.Text = ""
     End Sub
 
-    Private Sub btnContinuar1_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnContinuar1_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnContinuar1.GotFocus
         lblNotice1.Text = ""
     End Sub
 
-    Private Sub btnSalir1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSalir1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSalir1.GotFocus
         lblNotice1.Text = ""
     End Sub
 
@@ -398,7 +402,7 @@ Partial Public Class frmExcelImportCommon
     ''' Runs its body only once because inicio is cleared first. It probes SpreadsheetGear by
     ''' creating a workbook, and if that fails the form closes.
     ''' </summary>
-    Private Sub frmExcelImport_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmExcelImport_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If inicio Then
             inicio = False
             Cursor = Cursors.WaitCursor
@@ -507,10 +511,18 @@ Partial Public Class frmExcelImportCommon
         End If
     End Function
 
-    Private Sub frmExcelImport_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmExcelImport_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.Escape Then
             Me.Dispose()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' "Salir" of every step closes the form, as Escape does.
+    ''' </summary>
+    Private Sub btnSalir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSalir1.Click, btnSalir2.Click, _
+        btnSalir3.Click, btnSalir4.Click, btnSalir5.Click
+        Me.Dispose()
     End Sub
 
     Private Sub lstSheet_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstSheet.DoubleClick

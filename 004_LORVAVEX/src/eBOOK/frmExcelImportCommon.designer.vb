@@ -1,4 +1,5 @@
 Namespace eBOOK
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmExcelImportCommon
     Inherits System.Windows.Forms.Form
 
@@ -1235,6 +1236,71 @@ Partial Class frmExcelImportCommon
         Me.ResumeLayout(False)
 
     End Sub
+
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents lblTitulo As System.Windows.Forms.Label
+    Friend WithEvents grpButtons As System.Windows.Forms.GroupBox
+    Friend WithEvents lblNotice1Old As System.Windows.Forms.Label
+    Friend WithEvents btnContinuar1 As System.Windows.Forms.Button
+    Friend WithEvents btnRegresar1 As System.Windows.Forms.Button
+    Friend WithEvents btnSalir1 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents pnlPaso1 As System.Windows.Forms.Label
+    Friend WithEvents lblDescPaso1 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtFileNameOld As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents btnBrowseOld As System.Windows.Forms.Button
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents btnContinuar2 As System.Windows.Forms.Button
+    Friend WithEvents btnRegresar2 As System.Windows.Forms.Button
+    Friend WithEvents btnSalir2 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnCalcs As System.Windows.Forms.Button
+    Friend WithEvents btnContinuar3 As System.Windows.Forms.Button
+    Friend WithEvents btnRegresar3 As System.Windows.Forms.Button
+    Friend WithEvents btnSalir3 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnContinuar4 As System.Windows.Forms.Button
+    Friend WithEvents btnRegresar4 As System.Windows.Forms.Button
+    Friend WithEvents btnSalir4 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
+    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
+    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnContinuar5 As System.Windows.Forms.Button
+    Friend WithEvents btnRegresar5 As System.Windows.Forms.Button
+    Friend WithEvents btnSalir5 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox14 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox15 As System.Windows.Forms.GroupBox
+    Friend WithEvents rdoUpdateBook As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox17 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents DocumentationButton As System.Windows.Forms.Button
 
 End Class
 End Namespace

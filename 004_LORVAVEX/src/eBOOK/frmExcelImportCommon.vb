@@ -46,7 +46,7 @@ Partial Public Class frmExcelImportCommon
     Friend WithEvents txtBook As System.Windows.Forms.TextBox
     Friend WithEvents txtTemplate As System.Windows.Forms.TextBox
 
-    Private Sub btnContinuar1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnContinuar1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnContinuar1.Click
         If Me.txtFileName.Text.Trim.Length = 0 Then
             MessageBox.Show("Por favor especifique el nombre del archivo a importar")
             Exit Sub
@@ -225,7 +225,7 @@ Partial Public Class frmExcelImportCommon
         End Try
     End Sub
 
-    Private Sub frmExcelImport_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmExcelImport_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.txtTemplate.Tag = ""
         Me.txtBook.Tag = ""
 

@@ -1,0 +1,30 @@
+Option Strict On
+Option Explicit On
+
+Namespace My.Resources
+
+    ''' <summary>
+    ''' The strings of My Project/Resources.resx.
+    ''' </summary>
+    <Global.Microsoft.VisualBasic.HideModuleName()>
+    Friend Module Resources
+
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If resourceMan Is Nothing Then
+                    resourceMan = New Global.System.Resources.ResourceManager("LORVAVEX.Resources", GetType(Resources).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend ReadOnly Property AssemblyName() As String
+            Get
+                Return ResourceManager.GetString("AssemblyName")
+            End Get
+        End Property
+
+    End Module
+End Namespace
