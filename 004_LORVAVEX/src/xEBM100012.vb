@@ -101,6 +101,89 @@ Partial Public Class xEBM100012
         PerformOption("ConfScheduleBarButtonItem_ItemClick", "FB")
     End Sub
 
+    Private Sub AccountConsolidationBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles AccountConsolidationBarButtonItem.ItemClick
+        PerformOption("AccountConsolidationBarButtonItem_ItemClick", "EA")
+    End Sub
+
+    Private Sub PrismaGetMonthBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles PrismaGetMonthBarButtonItem.ItemClick
+        PerformOption("PrismaGetMonthBarButtonItem_ItemClick", "EB")
+    End Sub
+
+    Private Sub AvisosBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles AvisosBarButtonItem.ItemClick
+        PerformOption("AvisosBarButtonItem_ItemClick", "ABL")
+    End Sub
+
+    Private Sub ScheduleConfigBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles ScheduleConfigBarButtonItem.ItemClick
+        PerformOption("ScheduleConfigBarButtonItem_ItemClick", "ABI")
+    End Sub
+
+    Private Sub BanquetesBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BanquetesBarButtonItem.ItemClick
+        PerformOption("BanquetesBarButtonItem_ItemClick", "EF")
+    End Sub
+
+    Private Sub SemaphoreBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles SemaphoreBarButtonItem.ItemClick
+        PerformOption("SemaphoreBarButtonItem_ItemClick", "ABJ")
+    End Sub
+
+    Private Sub BookDeleteBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BookDeleteBarButtonItem.ItemClick
+        PerformOption("BookDeleteBarButtonItem_ItemClick", "DA")
+    End Sub
+
+    Private Sub TecMilCreateWSBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles TecMilCreateWSBarButtonItem.ItemClick
+        PerformOption("TecMilCreateWSBarButtonItem_ItemClick", "EC")
+    End Sub
+
+    Private Sub DirectoryConfigurationBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles DirectoryConfigurationBarButtonItem.ItemClick
+        PerformOption("DirectoryConfigurationBarButtonItem_ItemClick", "ABK")
+    End Sub
+
+    Private Sub TecMilListDistributionBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles TecMilListDistributionBarButtonItem.ItemClick
+        PerformOption("TecMilListDistributionBarButtonItem_ItemClick", "ED")
+    End Sub
+
+    Private Sub ExecuteChkBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles ExecuteChkBarButtonItem.ItemClick
+        PerformOption("ExecuteChkBarButtonItem_ItemClick", "DI")
+    End Sub
+
+    Private Sub TecMilPromoterListBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles TecMilPromoterListBarButtonItem.ItemClick
+        PerformOption("TecMilPromoterListBarButtonItem_ItemClick", "EE")
+    End Sub
+
+    Private Sub GeneralConfigBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles GeneralConfigBarButtonItem.ItemClick
+        PerformOption("GeneralConfigBarButtonItem_ItemClick", "A")
+    End Sub
+
+    Private Sub mnuABE_ProcessConfigBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuABE_ProcessConfigBarButtonItem.ItemClick
+        PerformOption("mnuABE_ProcessConfigBarButtonItem_ItemClick", "ABE")
+    End Sub
+
+    Private Sub ImportBookFromProjectBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles ImportBookFromProjectBarButtonItem.ItemClick
+        PerformOption("ImportBookFromProjectBarButtonItem_ItemClick", "DB")
+    End Sub
+
+    Private Sub mnuABG_TaskListsBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuABG_TaskListsBarButtonItem.ItemClick
+        PerformOption("mnuABG_TaskListsBarButtonItem_ItemClick", "ABG")
+    End Sub
+
+    Private Sub mnuABH_IntegradorBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuABH_IntegradorBarButtonItem.ItemClick
+        PerformOption("mnuABH_IntegradorBarButtonItem_ItemClick", "ABH")
+    End Sub
+
+    Private Sub mnuDEA_CreateCommonTemplateBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuDEA_CreateCommonTemplateBarButtonItem.ItemClick
+        PerformOption("mnuDEA_CreateCommonTemplateBarButtonItem_ItemClick", "DEA")
+    End Sub
+
+    Private Sub mnuDEB_ImportCommonTemplateBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuDEB_ImportCommonTemplateBarButtonItem.ItemClick
+        PerformOption("mnuDEB_ImportCommonTemplateBarButtonItem_ItemClick", "DEB")
+    End Sub
+
+    Private Sub mnuEG_DineroElectronicoBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuEG_DineroElectronicoBarButtonItem.ItemClick
+        PerformOption("mnuEG_DineroElectronicoBarButtonItem_ItemClick", "EG")
+    End Sub
+
+    Private Sub ExitBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles ExitBarButtonItem.ItemClick
+        Close()
+    End Sub
 #End Region 'System Defined Code
 
     ''' <summary>

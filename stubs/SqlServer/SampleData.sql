@@ -3,7 +3,7 @@
 
 -- Excel import with a common template (options DEA and DEB): the configuration book
 -- CONFIGIMPORTEXCEL (9001) holds the prompts of each template; prompt "Sucursal" of the sample
--- template "Ventas" (9001) takes its valid values from the book SUCURSALES (9002) through help 1.
+-- template "Ventas" (9001) takes its valid values from the book SUCURSALES (9002) through help 9001.
 SET IDENTITY_INSERT dbCONF_BLOQ ON;
 IF NOT EXISTS (SELECT 1 FROM dbCONF_BLOQ WHERE CVE_BLOQ = 9001)
 INSERT INTO dbCONF_BLOQ (CVE_BLOQ, CVE_DOC, DES_BLOQ, FOL_ACT, EXCEL) VALUES (9001, 0, 'CONFIGIMPORTEXCEL', 0, 0)
@@ -27,8 +27,8 @@ IF NOT EXISTS (SELECT 1 FROM dbENC9002)
 INSERT INTO dbENC9002 (num_doc, cve_bloq, CLAVE, NOMBRE) VALUES (1, 9002, 'MTY', 'Monterrey'), (2, 9002, 'GDL', 'Guadalajara'), (3, 9002, 'CDMX', 'Ciudad de Mexico')
 GO
 SET IDENTITY_INSERT dbTAB_EST ON;
-IF NOT EXISTS (SELECT 1 FROM dbTAB_EST WHERE ID = 1)
-INSERT INTO dbTAB_EST (ID, TABLA, CAMPO1, DESCRIPCION) VALUES (1, 'dbENC9002', 'CLAVE', 'Sucursales')
+IF NOT EXISTS (SELECT 1 FROM dbTAB_EST WHERE ID = 9001)
+INSERT INTO dbTAB_EST (ID, TABLA, CAMPO1, DESCRIPCION) VALUES (9001, 'dbENC9002', 'CLAVE', 'Sucursales')
 SET IDENTITY_INSERT dbTAB_EST OFF;
 GO
 SET IDENTITY_INSERT dbCONF_DOC ON;
@@ -37,10 +37,15 @@ INSERT INTO dbCONF_DOC (CVE_DOC, DESC_DOC) VALUES (9001, 'Ventas')
 SET IDENTITY_INSERT dbCONF_DOC OFF;
 GO
 IF NOT EXISTS (SELECT 1 FROM dbENC9001 WHERE ID_DOC = 9001)
-INSERT INTO dbENC9001 (num_doc, cve_bloq, ID_DOC, LISTORDER, PROMPT, HELPID) VALUES (1, 9001, 9001, 1, 'Sucursal', 1)
+INSERT INTO dbENC9001 (num_doc, cve_bloq, ID_DOC, LISTORDER, PROMPT, HELPID) VALUES (1, 9001, 9001, 1, 'Sucursal', 9001)
 GO
 IF NOT EXISTS (SELECT 1 FROM dbExcelImportConf WHERE ID_DOC = 9001)
 INSERT INTO dbExcelImportConf (CVE_BLOQ, ID_DOC, HOJA_TRABAJO, DES_BLOQ, ULT_IMPORT, ULT_ARCHIVO, INC_COL, NOM_COL, TIP_COL)
 VALUES (0, 9001, 'Ventas', '', getdate(), 'Ventas.xls', 'I', 'Fecha', 'F'), (0, 9001, 'Ventas', '', getdate(), 'Ventas.xls', 'I', 'Cliente', 'T'),
        (0, 9001, 'Ventas', '', getdate(), 'Ventas.xls', 'I', 'Importe', 'N'), (0, 9001, 'Ventas', '', getdate(), 'Ventas.xls', 'I', 'Clave', 'C')
+GO
+
+-- The user demo (password demo), to log in with: ./start.sh demo demo
+IF NOT EXISTS (SELECT 1 FROM dbUSUARIOS WHERE LOGIN = 'demo')
+INSERT INTO dbUSUARIOS (LOGIN, PASSWORD, INICIALES) VALUES ('demo', 'demo', 'DM')
 GO

@@ -22,10 +22,7 @@ Public Class ExcelImportTests
     Public Sub New()
         UseNewDatabase()
         cs = [GLOBAL].CONFIG.SystemConnectionString
-        Dim script As String = File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(ExcelImportTests).Assembly.Location), "SampleData.sql"))
-        For Each batch As String In Regex.Split(script, "^\s*GO\s*$", RegexOptions.Multiline)
-            If batch.Trim() <> "" Then SqlHelper.ExecuteNonQuery(batch, cs)
-        Next
+        AddSampleData()
         ' As the start does.
         Configuracion.daConfig = New DataAccess.CLS_DATA(cs)
         Configuracion.daConfig.SetDataAdapter_("SELECT * FROM dbMAESTRA WHERE 1 > 2")
@@ -79,7 +76,7 @@ Public Class ExcelImportTests
         f.txtTemplateName.Text = "Ventas 2"
         f.btnGuardar.PerformClick()
         Dim id As Integer = CInt(SqlHelper.ExecuteScalar("SELECT CVE_DOC FROM dbCONF_DOC WHERE DESC_DOC = 'Ventas 2'", cs))
-        SqlHelper.ExecuteNonQuery("INSERT INTO dbENC9001 (ID_DOC, LISTORDER, PROMPT, HELPID) VALUES (@id, 1, 'Sucursal', 1)", cs, New SqlParameter("@id", id))
+        SqlHelper.ExecuteNonQuery("INSERT INTO dbENC9001 (ID_DOC, LISTORDER, PROMPT, HELPID) VALUES (@id, 1, 'Sucursal', 9001)", cs, New SqlParameter("@id", id))
         Return id
     End Function
 

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports LORVAVEX.EVRERA
 Imports LORVAVEX.EVRERA.BusinessLayer
 Imports LORVAVEX.MINETRA.WinForms.Chk_Net
@@ -42,5 +43,15 @@ Public Module TestDatabase
         If WithSchema Then CLS_ChkNet.ChkNetVerifyTables()
         Return folder
     End Function
+
+    ''' <summary>
+    ''' Runs the sample data script (stubs/SqlServer/SampleData.sql) over the current database.
+    ''' </summary>
+    Public Sub AddSampleData()
+        Dim script As String = File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(TestDatabase).Assembly.Location), "SampleData.sql"))
+        For Each batch As String In Regex.Split(script, "^\s*GO\s*$", RegexOptions.Multiline)
+            If batch.Trim() <> "" Then DataAccess.SqlHelper.ExecuteNonQuery(batch, [GLOBAL].CONFIG.SystemConnectionString)
+        Next
+    End Sub
 
 End Module
