@@ -22,7 +22,7 @@ Public Class CLS_ChkNet
             For Each batch As String In Regex.Split(script, "^\s*GO\s*$", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
                 If batch.Trim() <> String.Empty Then SqlHelper.ExecuteNonQuery(batch, [GLOBAL].CONFIG.SystemConnectionString)
             Next
-            For Each Book As Object In New Object() {New CLS_MatriculaBAL, New CLS_PolicyFieldConfigBAL, New CLS_IntegradorPestanasBAL, New CLS_MesesBAL}
+            For Each Book As Object In New Object() {New CLS_MatriculaBAL, New CLS_PolicyFieldConfigBAL, New CLS_IntegradorPestanasBAL, New CLS_MesesBAL, New CLS_ProductoSatelliteBAL}
                 Book.GetBookStructure(Book.GetType().Assembly.GetName().Name).CreateOrUpdate(Book.Version)
             Next
             With New CLS_MesesBAL

@@ -61,6 +61,21 @@ Public Class CLS_Config99
         End Get
     End Property
 
+    ''' <summary>
+    ''' Addresses of the maker's licence and products web services.
+    ''' </summary>
+    Public ReadOnly Property LicenseServiceUrl As String
+        Get
+            Return GetValue("LicenseServiceUrl")
+        End Get
+    End Property
+
+    Public ReadOnly Property ProductsServiceUrl As String
+        Get
+            Return GetValue("ProductsServiceUrl")
+        End Get
+    End Property
+
     Public ReadOnly Property SystemConnectionString As String
         Get
             Return BuildConnectionString(DbSystem)

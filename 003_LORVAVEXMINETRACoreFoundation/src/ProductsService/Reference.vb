@@ -49,4 +49,30 @@ Namespace ProductsService
         End Property
     End Class
     
+    ''' <summary>
+    ''' Client of the maker's products web service (SOAP 1.1, document/literal). Only the call the
+    ''' program makes is here; the caller sets Url (the ProductsServiceUrl setting).
+    ''' </summary>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.3761.0"),  _
+     System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     System.Web.Services.WebServiceBindingAttribute(Name:="ProductsSoap", [Namespace]:="http://tempuri.org/")>  _
+    Partial Public Class Products
+        Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
+
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/RegisterProductVersion", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Sub RegisterProductVersion(ByVal user As String, ByVal password As String, ByVal projectCode As Integer, ByVal productName As String, ByVal version As String)
+            Me.Invoke("RegisterProductVersion", New Object() {user, password, projectCode, productName, version})
+        End Sub
+    End Class
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.3761.0"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://tempuri.org/")>  _
+    Partial Public Class CLS_InstalacionInfo
+    End Class
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.3761.0"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://tempuri.org/")>  _
+    Partial Public Class CLS_VersionBoletinInfo
+    End Class
+
 End Namespace
