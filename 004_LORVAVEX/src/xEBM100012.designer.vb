@@ -38,6 +38,7 @@ Partial Class xEBM100012
         Me.mnuEG_DineroElectronicoBarButtonItem = New DevExpress.XtraBars.BarButtonItem()
         Me.BarButtonItem1 = New DevExpress.XtraBars.BarButtonItem()
         Me.BarButtonItem2 = New DevExpress.XtraBars.BarButtonItem()
+        Me.UtilitiesRibbonPage = New DevExpress.XtraBars.Ribbon.RibbonPage()
         Me.UtilitiesRibbonPageGroup = New DevExpress.XtraBars.Ribbon.RibbonPageGroup()
         Me.SuspendLayout()
         Me.GeneralConfigBarButtonItem.Caption = "Configuración general"
@@ -146,17 +147,22 @@ Partial Class xEBM100012
         Me.UtilitiesRibbonPageGroup.ItemLinks.Add(Me.UserAndPrivilegsBarSubItem)
         Me.UtilitiesRibbonPageGroup.ItemLinks.Add(Me.BarSubItem1)
         Me.UtilitiesRibbonPageGroup.ItemLinks.Add(Me.BarSubItem2)
-        Me.MainRibbonPage.Groups.Add(Me.UtilitiesRibbonPageGroup)
+        Me.UtilitiesRibbonPage.Name = "UtilitiesRibbonPage"
+        Me.UtilitiesRibbonPage.Text = "Utilerías"
+        Me.UtilitiesRibbonPage.Groups.Add(Me.UtilitiesRibbonPageGroup)
+        Me.RibbonControl.Pages.Add(Me.UtilitiesRibbonPage)
         '
         'xEBM100012
         '
         Me.Name = "xEBM100012"
         Me.Text = "LORVAVEX"
+        Me.ClientSize = New System.Drawing.Size(1024, 640)
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         Me.ResumeLayout(False)
 
     End Sub
 
+    Friend WithEvents UtilitiesRibbonPage As DevExpress.XtraBars.Ribbon.RibbonPage
     Friend WithEvents UtilitiesRibbonPageGroup As DevExpress.XtraBars.Ribbon.RibbonPageGroup
 
     Friend WithEvents BookDeleteBarButtonItem As DevExpress.XtraBars.BarButtonItem
