@@ -95,11 +95,12 @@ Namespace System.DirectoryServices.AccountManagement
         Friend Function FindUsers(term As String) As List(Of UserPrincipal)
             Dim list As New List(Of UserPrincipal)
             Using root As DirectoryEntry = Entry(m_Root)
-                Using s As DirectorySearcher = Searcher(root, "(&(objectClass=user)" & term & ")")
-                    For Each r As SearchResult In s.FindAll()
-                        list.Add(New UserPrincipal(Me, r))
-                    Next
-                End Using
+                ' Not disposed: Mono's LDAP client can throw from Disconnect while its reader thread
+                ' still runs; the connection closes with the searcher's collection.
+                Dim s As DirectorySearcher = Searcher(root, "(&(objectClass=user)" & term & ")")
+                For Each r As SearchResult In s.FindAll()
+                    list.Add(New UserPrincipal(Me, r))
+                Next
             End Using
             Return list
         End Function
