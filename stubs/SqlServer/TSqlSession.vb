@@ -4,6 +4,7 @@
 ' Stored procedures are kept as text in the table __procedures; a procedure runs when its body is
 ' plain statements (its @parameters bound), else it answers that the stand-in does not run T-SQL
 ' control flow. USE, BACKUP DATABASE (a copy of the file), EXEC, SET (ignored) are done here.
+' Views sysobjects, sysusers and sysindexes (name, id of its table) answer the old catalogue.
 Imports System.Collections.Generic
 Imports System.Globalization
 Imports System.IO
@@ -60,6 +61,7 @@ Friend Class Session
             "UNION ALL SELECT 1000000 + rowid, name, 'P', definition FROM main.__procedures;" &
             "CREATE TEMP VIEW sysobjects AS SELECT name, id, xtype, xtype AS type, 1 AS uid FROM __objects;" &
             "CREATE TEMP VIEW sysusers AS SELECT 1 AS uid, 'dbo' AS name;" &
+            "CREATE TEMP VIEW sysindexes AS SELECT name, (SELECT id FROM __objects o WHERE o.name = tbl_name) AS id FROM main.sqlite_master WHERE type = 'index' AND sql IS NOT NULL;" &
             "CREATE TEMP VIEW INFORMATION_SCHEMA_TABLES AS SELECT '{0}' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, " &
             "CASE xtype WHEN 'U' THEN 'BASE TABLE' ELSE 'VIEW' END AS TABLE_TYPE FROM __objects WHERE xtype IN ('U','V');" &
             "CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT '{0}' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, " &
