@@ -2,6 +2,8 @@
 ' vendor's code): DevExpress.XtraBars — bar items. Each place that shows an item (a ribbon page, a
 ' status bar, a sub item's drop-down) shows it as a real tool strip button; clicking that button,
 ' or calling PerformClick, raises the item's ItemClick with ItemClickEventArgs.Item.
+' DevExpress.XtraBars.Docking — a dock manager docks DockPanels (a caption over a ControlContainer)
+' on an edge of its Form.
 Imports DevExpress.Utils
 
 Namespace DevExpress.XtraBars
@@ -231,8 +233,37 @@ Namespace DevExpress.XtraBars
 End Namespace
 
 Namespace DevExpress.XtraBars.Docking
+    Public Enum DockingStyle
+        Float
+        Top
+        Bottom
+        Left
+        Right
+        Fill
+    End Enum
+
+    ''' <summary>A docked panel: its caption (Text) on top of its ControlContainer.</summary>
+    Public Class DockPanel
+        Inherits Panel
+
+        Private ReadOnly caption As New Label With {.Dock = DockStyle.Top, .Height = 18}
+
+        Public Sub New()
+            Width = 200
+            Controls.Add(ControlContainer)
+            Controls.Add(caption)
+        End Sub
+
+        Public ReadOnly Property ControlContainer As New Panel With {.Dock = DockStyle.Fill}
+
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
+            caption.Text = Text
+            MyBase.OnTextChanged(e)
+        End Sub
+    End Class
+
     ''' <summary>The dock manager of a form or user control: keeps Form and TopZIndexControls as
-    ''' the designer sets them.</summary>
+    ''' the designer sets them, docks panels on Form's edges and keeps a restored layout's text.</summary>
     Public Class DockManager
         Inherits Component
         Implements ISupportInitialize
@@ -246,6 +277,18 @@ Namespace DevExpress.XtraBars.Docking
 
         Public Property Form As ContainerControl
         Public ReadOnly Property TopZIndexControls As New List(Of String)
+        Public ReadOnly Property Panels As New List(Of DockPanel)
+        Public ReadOnly Property LayoutXml As String
+
+        Public Sub AddPanel(dock As DockingStyle, panel As DockPanel)
+            panel.Dock = If(dock = DockingStyle.Float, DockStyle.None, CType([Enum].Parse(GetType(DockStyle), dock.ToString()), DockStyle))
+            Form.Controls.Add(panel)
+            Panels.Add(panel)
+        End Sub
+
+        Public Sub RestoreLayoutFromStream(stream As IO.Stream)
+            _LayoutXml = New IO.StreamReader(stream).ReadToEnd()
+        End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub

@@ -23,5 +23,32 @@ Namespace My.Resources
             End Get
         End Property
 
+        ''' <summary>
+        ''' Images the designers name (not in Resources.resx: no art here, so each is Nothing).
+        ''' </summary>
+        Friend ReadOnly Property _2() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("2"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _6() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("6"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Printer() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Printer"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property add_32x32() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("add_32x32"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
     End Module
 End Namespace

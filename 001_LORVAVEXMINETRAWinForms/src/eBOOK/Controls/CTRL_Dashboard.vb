@@ -569,6 +569,54 @@ Partial Public Class CTRL_Dashboard
             Throw New Exception(String.Format("GetChartStatus: {0}", ex.Message))
         End Try
     End Function
+    ''' <summary>
+    ''' The filter of every grid item, by component name.
+    ''' </summary>
+    Private Function GetGridFilters() As Hashtable
+        Try
+            Dim filters As New Hashtable
+            For Each item In StandartDashboardViewer.Dashboard.Items
+                Dim grid = TryCast(StandartDashboardViewer.GetUnderlyingControl(item.ComponentName), DevExpress.XtraGrid.GridControl)
+                If grid IsNot Nothing Then filters.Add(item.ComponentName, CType(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView).ActiveFilterString)
+            Next
+            Return filters
+        Catch ex As Exception
+            Throw New Exception(String.Format("GetGridFilters: {0}", ex.Message))
+        End Try
+    End Function
+    ''' <summary>
+    ''' Puts back on each grid item the filter GetGridFilters read.
+    ''' </summary>
+    Private Sub SetGridFilters(State As Hashtable)
+        Try
+            For Each entry As DictionaryEntry In State
+                Dim grid = TryCast(StandartDashboardViewer.GetUnderlyingControl(entry.Key.ToString), DevExpress.XtraGrid.GridControl)
+                If grid IsNot Nothing Then CType(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView).ActiveFilterString = CStr(entry.Value)
+            Next
+        Catch ex As Exception
+            Throw New Exception(String.Format("SetGridFilters: {0}", ex.Message))
+        End Try
+    End Sub
+    ''' <summary>
+    ''' Puts back the axis ranges GetChartStatus read, under the same keys, on the charts that
+    ''' hold them.
+    ''' </summary>
+    Private Sub SetStateCharts(State As Hashtable)
+        Try
+            For Each item In StandartDashboardViewer.Dashboard.Items
+                Dim ComponetName = item.ComponentName
+                If Not ComponetName.Contains("chart") OrElse Not State.ContainsKey(ComponetName & "AxisXMinValue") Then Continue For
+                Dim chartControl = CType(StandartDashboardViewer.GetUnderlyingControl(ComponetName), DevExpress.XtraCharts.ChartControl)
+                Dim diagram = CType(chartControl.Diagram, DevExpress.XtraCharts.XYDiagram)
+                diagram.AxisX.VisualRange.MinValue = State(ComponetName & "AxisXMinValue")
+                diagram.AxisX.VisualRange.MaxValue = State(ComponetName & "AxisXMaxValue")
+                diagram.AxisY.VisualRange.MinValue = State(ComponetName & "AxisYMinValue")
+                diagram.AxisY.VisualRange.MaxValue = State(ComponetName & "AxisYMaxValue")
+            Next
+        Catch ex As Exception
+            Throw New Exception(String.Format("SetStateCharts: {0}", ex.Message))
+        End Try
+    End Sub
 
     Public Sub SetProgramMessage(Message As String)
 
