@@ -152,6 +152,11 @@ Public Class CTRL_CrystalReportViewer
             SendEmailToolStripButton.ToolTipText = "Enviar por email"
             Toolbar.Items.Insert(1, SendEmailToolStripButton)
             Toolbar.Items.Insert(2, New System.Windows.Forms.ToolStripSeparator)
+            ' Print and the three exports follow the separator, each calling its handler.
+            Toolbar.Items.Insert(3, New ToolStripButton("", DevExpress.Images.ImageResourceCache.Default.GetImage("images/print/print_16x16.png"), Sub(s, a) PrintBarButtonItem_ItemClick(s, Nothing)) With {.ToolTipText = "Imprimir"})
+            Toolbar.Items.Insert(4, New ToolStripButton("", DevExpress.Images.ImageResourceCache.Default.GetImage("images/export/exporttoxls_16x16.png"), Sub(s, a) ExportExcelBarButtonItem_ItemClick(s, Nothing)) With {.ToolTipText = "Exportar a Excel"})
+            Toolbar.Items.Insert(5, New ToolStripButton("", DevExpress.Images.ImageResourceCache.Default.GetImage("images/export/exporttodoc_16x16.png"), Sub(s, a) ExportWordBarButtonItem_ItemClick(s, Nothing)) With {.ToolTipText = "Exportar a Word"})
+            Toolbar.Items.Insert(6, New ToolStripButton("", DevExpress.Images.ImageResourceCache.Default.GetImage("images/export/exporttopdf_16x16.png"), Sub(s, a) ExportPDFBarButtonItem_ItemClick(s, Nothing)) With {.ToolTipText = "Exportar a PDF"})
 
         End If
         ClientPanel.Controls.Add(ReportViewer)
@@ -209,7 +214,7 @@ Public Class CTRL_CrystalReportViewer
                     ' parameterless constructor was used, Integrator_FieldsRelations is Nothing
                     ' and the refresh fails here the same way.
                     For Each rel In Integrator_FieldsRelations
-                        Dim value = BookDocRow(rel.ParentFieldName)
+                        Dim value = If(BookDocRow.Table.Columns.Contains(rel.ParentFieldName), BookDocRow(rel.ParentFieldName), Nothing)
                         If value Is Nothing Then
                             Throw New Exception(String.Format("No se encontró el campo padre relacional [{0}].", rel.ParentFieldName))
                         End If
