@@ -56,9 +56,12 @@ Namespace System.DirectoryServices.AccountManagement
             If parts.Length > 2 Then BindPassword = parts(2)
             Try
                 If String.IsNullOrEmpty(name) OrElse parts(0) = "" Then Throw New ArgumentException(String.Format("Unknown domain '{0}'", name))
-                Using root As DirectoryEntry = Entry(m_Root)
-                    Dim unused = Searcher(root, Nothing, SearchScope.Base).FindOne()
-                End Using
+                Dim root As DirectoryEntry = Entry(m_Root), s As DirectorySearcher = Searcher(root, Nothing, SearchScope.Base)
+                Try
+                    s.FindOne()
+                Finally
+                    Release(s, root)
+                End Try
             Catch ex As Exception
                 Throw New PrincipalServerDownException("The server could not be contacted.", ex)
             End Try
@@ -94,16 +97,30 @@ Namespace System.DirectoryServices.AccountManagement
         ''' <summary>Users matching an LDAP filter term (Nothing: every user), read with the context's bind.</summary>
         Friend Function FindUsers(term As String) As List(Of UserPrincipal)
             Dim list As New List(Of UserPrincipal)
-            Using root As DirectoryEntry = Entry(m_Root)
-                ' Not disposed: Mono's LDAP client can throw from Disconnect while its reader thread
-                ' still runs; the connection closes with the searcher's collection.
-                Dim s As DirectorySearcher = Searcher(root, "(&(objectClass=user)" & term & ")")
+            Dim root As DirectoryEntry = Entry(m_Root), s As DirectorySearcher = Searcher(root, "(&(objectClass=user)" & term & ")")
+            Try
                 For Each r As SearchResult In s.FindAll()
                     list.Add(New UserPrincipal(Me, r))
                 Next
-            End Using
+            Finally
+                Release(s, root)
+            End Try
             Return list
         End Function
+
+        ''' <summary>Mono's LDAP client can throw from Disconnect, from its finalizer too (which ends
+        ''' the process), and its reader thread can throw when the connection is closed under it: the
+        ''' connection of each entry and searcher used here is taken from it, kept from the finalizer
+        ''' and left to end with the server's side (an entry keeps the properties it has read).</summary>
+        Friend Shared Sub Release(ParamArray items As Object())
+            For Each item As Object In items
+                Dim field As Reflection.FieldInfo = item.GetType().GetField("_conn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Dim conn As Object = field.GetValue(item)
+                If conn Is Nothing Then Continue For
+                GC.SuppressFinalize(conn)
+                field.SetValue(item, Nothing)
+            Next
+        End Sub
 
         Friend Shared Function Escape(value As String) As String
             Return value.Replace("\", "\5c").Replace("*", "\2a").Replace("(", "\28").Replace(")", "\29").Replace(ChrW(0), "\00")
@@ -121,9 +138,12 @@ Namespace System.DirectoryServices.AccountManagement
             Dim dn As String = If(userName.Contains("="), userName, FindDN(userName))
             If dn Is Nothing Then Return False
             Try
-                Using e As DirectoryEntry = Entry(m_Root, dn, password)
-                    Searcher(e, Nothing, SearchScope.Base).FindOne()
-                End Using
+                Dim e As DirectoryEntry = Entry(m_Root, dn, password), s As DirectorySearcher = Searcher(e, Nothing, SearchScope.Base)
+                Try
+                    s.FindOne()
+                Finally
+                    Release(s, e)
+                End Try
                 Return True
             Catch ex As LdapException When ex.ResultCode = LdapException.INVALID_CREDENTIALS
                 Return False
@@ -197,7 +217,10 @@ Namespace System.DirectoryServices.AccountManagement
 
         ''' <summary>The user's entry, bound as the context binds.</summary>
         Public Function GetUnderlyingObject() As Object
-            Return m_Context.Entry(m_Path)
+            Dim e As DirectoryEntry = m_Context.Entry(m_Path)
+            e.RefreshCache()
+            PrincipalContext.Release(e)
+            Return e
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -31,7 +31,7 @@ Public MustInherit Class SoapStandIn
                                              Dim client = l.AcceptTcpClient()
                                              ThreadPool.QueueUserWorkItem(Sub() Serve(client))
                                          Loop
-                                     Catch ex As Exception When TypeOf ex Is SocketException OrElse TypeOf ex Is ObjectDisposedException
+                                     Catch ex As Exception When TypeOf ex Is SocketException OrElse TypeOf ex Is ObjectDisposedException OrElse TypeOf ex Is InvalidOperationException
                                      End Try
                                  End Sub) With {.IsBackground = True}
         accept.Start()

@@ -36,7 +36,7 @@ Public Class Server
                 Dim client = l.AcceptTcpClient()
                 ThreadPool.QueueUserWorkItem(Sub() Serve(client))
             Loop
-        Catch ex As Exception When TypeOf ex Is SocketException OrElse TypeOf ex Is ObjectDisposedException
+        Catch ex As Exception When TypeOf ex Is SocketException OrElse TypeOf ex Is ObjectDisposedException OrElse TypeOf ex Is InvalidOperationException
             ' stopped
         End Try
     End Sub
