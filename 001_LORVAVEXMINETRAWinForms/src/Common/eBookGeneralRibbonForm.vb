@@ -16,7 +16,6 @@ Public Class eBookGeneralRibbonForm
     Friend WithEvents FormNameBarStaticItem As New BarStaticItem
     Friend WithEvents ProgramMessageBarStaticItem As New BarStaticItem
     Friend WithEvents GeneralSmallImageCollection As New DevExpress.Utils.ImageCollection
-    Friend WithEvents LargeImageCollection As New DevExpress.Utils.ImageCollection
     Friend WithEvents RepositoryItemProgressBar1 As New DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
 
     ''' <summary>

@@ -408,6 +408,8 @@ Partial Public Class frmExcelImportCommon
                     TexboxColumn(i).Width = 100
                     TexboxColumn(i).TextBox.MaxLength = 20
                     TexboxColumn(i).TextBox.ContextMenu = ContextMenu2
+                    AddHandler TexboxColumn(i).TextBox.KeyDown, AddressOf IncColumn_Keydown
+                    AddHandler TexboxColumn(i).TextBox.Leave, AddressOf IncColumn_LEAVE
                     tstyle.GridColumnStyles.Add(TexboxColumn(i))
                 End If
 
@@ -429,6 +431,7 @@ Partial Public Class frmExcelImportCommon
                     TexboxColumn(i).Width = 100
                     TexboxColumn(i).TextBox.MaxLength = 20
                     TexboxColumn(i).TextBox.ContextMenu = ContextMenu1
+                    AddHandler TexboxColumn(i).TextBox.KeyDown, AddressOf typeColumn_Keydown
                     tstyle.GridColumnStyles.Add(TexboxColumn(i))
                 End If
                 ' Cifra Control is not edited by the user. validateGrid points the user to this
