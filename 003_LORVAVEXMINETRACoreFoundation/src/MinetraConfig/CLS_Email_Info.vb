@@ -1,4 +1,3 @@
-Option Explicit On
 
 Namespace MinetraConfig
     ''' <summary>
