@@ -9,10 +9,7 @@ Namespace eBook.BusinessLayer
 Public Class CLS_VirtualBook
 
     Public Enum eSourceType
-        SQL
-        FILE
         ACCESS
-        ORACLE
     End Enum
 
     ''' <summary>
