@@ -18,19 +18,16 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Property AllowFormGlass As DefaultBoolean = DefaultBoolean.Default
     End Class
 
-    Public Class RibbonPageGroup
+    ''' <summary>What a ribbon page and a page group share: a name, a text and a visibility whose
+    ''' changes the ribbon hears through Changed.</summary>
+    Public MustInherit Class RibbonPart
         Inherits Component
 
         Private m_Text As String
         Private m_Visible As Boolean = True
         Friend Changed As Action
 
-        Public Sub New()
-            ItemLinks.OnChanged = AddressOf RaiseChanged
-        End Sub
-
         Public Property Name As String
-        Public ReadOnly Property ItemLinks As New BarItemLinkCollection
 
         Public Property Text As String
             Get
@@ -52,49 +49,30 @@ Namespace DevExpress.XtraBars.Ribbon
             End Set
         End Property
 
-        Private Sub RaiseChanged()
+        Protected Sub RaiseChanged()
             If Changed IsNot Nothing Then Changed()
         End Sub
     End Class
 
-    Public Class RibbonPage
-        Inherits Component
+    Public Class RibbonPageGroup
+        Inherits RibbonPart
 
-        Private m_Text As String
-        Private m_Visible As Boolean = True
-        Friend Changed As Action
+        Public Sub New()
+            ItemLinks.OnChanged = AddressOf RaiseChanged
+        End Sub
+
+        Public ReadOnly Property ItemLinks As New BarItemLinkCollection
+    End Class
+
+    Public Class RibbonPage
+        Inherits RibbonPart
 
         Public Sub New()
             Groups.OnChanged = AddressOf RaiseChanged
             Groups.OnAdded = Sub(g) g.Changed = AddressOf RaiseChanged
         End Sub
 
-        Public Property Name As String
         Public ReadOnly Property Groups As New NotifyingCollection(Of RibbonPageGroup)
-
-        Public Property Text As String
-            Get
-                Return m_Text
-            End Get
-            Set(value As String)
-                m_Text = value
-                RaiseChanged()
-            End Set
-        End Property
-
-        Public Property Visible As Boolean
-            Get
-                Return m_Visible
-            End Get
-            Set(value As Boolean)
-                m_Visible = value
-                RaiseChanged()
-            End Set
-        End Property
-
-        Private Sub RaiseChanged()
-            If Changed IsNot Nothing Then Changed()
-        End Sub
     End Class
 
     Public Class RibbonToolbar
