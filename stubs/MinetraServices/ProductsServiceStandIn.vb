@@ -6,7 +6,7 @@ Public Class ProductsServiceStandIn
 
     Public ReadOnly Registrations As New List(Of Dictionary(Of String, String))
 
-    Protected Overrides Function Answer(operation As String, parameters As Dictionary(Of String, String)) As String
+    Protected Overrides Function Answer(operation As String, parameters As Dictionary(Of String, String)) As Object
         If operation <> "RegisterProductVersion" Then Throw New Exception("Operación no disponible: " & operation)
         SyncLock Registrations
             Registrations.Add(parameters)

@@ -1,7 +1,8 @@
 ' Base of the stand-ins for the maker's web services (not the real ones): an HTTP server on
 ' 127.0.0.1 that takes SOAP 1.1 requests (document/literal, wrapped, namespace
 ' http://tempuri.org/) one per connection, records the operation's name in Calls and answers
-' what Answer gives as <Op>Result, or a SOAP fault with the message of the exception it throws.
+' what Answer gives as <Op>Result (text, or the fields of an XElement), or a SOAP fault with the
+' message of the exception it throws.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -16,8 +17,8 @@ Public MustInherit Class SoapStandIn
     ''' <summary>Milliseconds each answer waits (a slow service).</summary>
     Public Property Delay As Integer
 
-    ''' <summary>The result's text, or Nothing for an operation that returns nothing.</summary>
-    Protected MustOverride Function Answer(operation As String, parameters As Dictionary(Of String, String)) As String
+    ''' <summary>The result's text, an XElement whose child elements are the result's fields, or Nothing for an operation that returns nothing.</summary>
+    Protected MustOverride Function Answer(operation As String, parameters As Dictionary(Of String, String)) As Object
 
     ''' <summary>Port 0 takes a free one (see Port).</summary>
     Public Sub Start(Optional port As Integer = 0)
@@ -77,7 +78,8 @@ Public MustInherit Class SoapStandIn
             Try
                 Dim result = Answer(op.Name.LocalName, op.Elements().ToDictionary(Function(e) e.Name.LocalName, Function(e) e.Value))
                 xml = String.Format("<{0}Response xmlns=""http://tempuri.org/"">{1}</{0}Response>", op.Name.LocalName,
-                                    If(result Is Nothing, "", String.Format("<{0}Result>{1}</{0}Result>", op.Name.LocalName, SecurityElement.Escape(result))))
+                                    If(result Is Nothing, "", String.Format("<{0}Result>{1}</{0}Result>", op.Name.LocalName,
+                                       If(TypeOf result Is XElement, String.Concat(CType(result, XElement).Elements()), SecurityElement.Escape(CStr(result))))))
             Catch ex As Exception
                 status = "500 Internal Server Error"
                 xml = "<soap:Fault><faultcode>soap:Server</faultcode><faultstring>" & SecurityElement.Escape(ex.Message) & "</faultstring></soap:Fault>"

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Reflection
 Imports System.Threading
@@ -12,7 +13,8 @@ Imports MinetraServices
 Imports Xunit
 
 ''' <summary>
-''' The licence check behind the licence stand-in (which refuses everything), with the products
+''' The licence check behind the licence stand-in (which refuses everything: deactivated, and
+''' ended the day before), with the products
 ''' stand-in recording registrations; both on free ports that Lorvavex.sys names.
 ''' </summary>
 Public Class LicenseTests
@@ -57,8 +59,20 @@ Public Class LicenseTests
     End Sub
 
     <Fact>
-    Public Sub Checked31DaysAgo_IsRefused_AndWarnsOfTheDaysOnTheThreadThatBuiltTheCallback()
+    Public Sub CheckedThreeDaysAgo_IsStoredDisabled_WithTheServicesExpiration()
+        SaveLocalLicense(Now.AddDays(-3))
+        RunCheck()
+        Assert.Equal({"IsServiceActive", "VerifyLicenseExpiration", "GetLicense"}, Licencias.Calls)
+        Dim Stored As CLS_LocalLicenseInfo = New CLS_LocalLicense().GetEntityObject()
+        Assert.False(Stored.Enabled)
+        Assert.Equal(Today, Stored.LastVerification.Date)
+        Assert.Equal(Today.AddDays(-1), Stored.ExpirationDate)
+    End Sub
+
+    <Fact>
+    Public Sub Checked31DaysAgo_ServiceUnreachable_WarnsOfTheDaysOnTheThreadThatBuiltTheCallback()
         SaveLocalLicense(Now.AddDays(-31))
+        Licencias.Stop()
         Dim Previous As SynchronizationContext = SynchronizationContext.Current
         Dim Response As CLS_BackgroundResponseInfo = Nothing, HandlerThread As Thread = Nothing
         Try
@@ -76,7 +90,6 @@ Public Class LicenseTests
         Finally
             SynchronizationContext.SetSynchronizationContext(Previous)
         End Try
-        Assert.Equal({"IsServiceActive", "VerifyLicenseExpiration", "GetLicense"}, Licencias.Calls)
         Assert.Equal("SHOW_MESSAGE", Response.StepCustom)
         Assert.StartsWith("Han pasado 31 días sin poder verificar", Response.MssgDet)
         Assert.Same(Thread.CurrentThread, HandlerThread)
@@ -113,7 +126,20 @@ Public Class LicenseTests
         Dim Satellite As CLS_SatelliteInfo = Assert.Single(New CLS_SatelliteBAL().GetAllSatellites())
         Assert.Equal("SAT1", Satellite.ProgramCode)
         Assert.Equal(New Date(2026, 2, 28), Satellite.ExpirationDate)
+        Assert.False(Satellite.LicenseEnabled)
         Assert.Empty(Licencias.Calls)
+    End Sub
+
+    <Fact>
+    Public Sub SatelliteWithSerialKey_IsStoredDisabled_WithTheServicesExpiration()
+        SqlHelper.ExecuteNonQuery("INSERT INTO dbSATELLITES (PROGRAMCODE, SERIALKEY, EXPIRATIONDATE, VERIFICATIONDATE, LICENSEENABLED) VALUES ('SAT1', 'KEY-1', @expiration, @checked, 1)",
+                                  [GLOBAL].CONFIG.SystemConnectionString, New SqlParameter("@expiration", Now.AddYears(1)), New SqlParameter("@checked", Today.AddDays(-3)))
+        RunCheck()
+        Assert.Equal({"IsServiceActive", "VerifySatelliteLicenseExpiration", "GetSatelliteSerialKey"}, Licencias.Calls)
+        Dim Satellite As CLS_SatelliteInfo = Assert.Single(New CLS_SatelliteBAL().GetAllSatellites())
+        Assert.False(Satellite.LicenseEnabled)
+        Assert.Equal(Today.AddDays(-1), Satellite.ExpirationDate)
+        Assert.Equal(Today, Satellite.VerificationDate)
     End Sub
 #End Region
 

@@ -36,11 +36,12 @@ Public Class CLS_LocalLicense
     End Function
 
     ''' <summary>
-    ''' The licence the service gave replaces the stored one of its serial, as checked now.
+    ''' The licence the service gave replaces the stored one of its serial, not enabled and not yet
+    ''' checked, so that the next check asks the service.
     ''' </summary>
     Public Function SaveDbMinetraLocal(Info As CLS_LicenseInfo) As Integer
         SqlHelper.ExecuteNonQuery("DELETE FROM dbLOCALLICENSE WHERE SERIAL = @serial", ConnectionString, New SqlParameter("@serial", Info.Serial))
-        Return Insert(Info.Serial, New CLS_LocalLicenseInfo With {.Enabled = True, .LastVerification = Now, .ExpirationDate = Info.ExpirationDate})
+        Return Insert(Info.Serial, New CLS_LocalLicenseInfo With {.Enabled = False, .LastVerification = Nothing, .ExpirationDate = Info.ExpirationDate})
     End Function
 
     Public Function Update(Info As CLS_LocalLicenseInfo) As Integer

@@ -35,10 +35,10 @@ Public Class CLS_SatelliteDAL
     End Sub
 
     ''' <summary>
-    ''' A product newly installed: enabled until its expiration date, with no serial key yet.
+    ''' A product newly installed, with no serial key yet: not enabled until the licence service says so.
     ''' </summary>
     Public Sub RegisterSatellite(ProgramCode As String, Version As String, ExpirationDate As Date)
-        SqlHelper.ExecuteNonQuery("INSERT INTO dbSATELLITES (PROGRAMCODE, VERSION, EXPIRATIONDATE, LICENSEENABLED) VALUES (@code, @version, @expiration, 1)",
+        SqlHelper.ExecuteNonQuery("INSERT INTO dbSATELLITES (PROGRAMCODE, VERSION, EXPIRATIONDATE, LICENSEENABLED) VALUES (@code, @version, @expiration, 0)",
                                   ConnectionString, New SqlParameter("@code", ProgramCode), New SqlParameter("@version", Version), New SqlParameter("@expiration", ExpirationDate))
     End Sub
 
