@@ -3,7 +3,8 @@
 ' the next one's first keyword starts), reads IF/ELSE and BEGIN/END, and rewrites the T-SQL
 ' forms LORVAVEX sends into SQLite: getdate(), TOP n, ISNULL, LEN, SCOPE_IDENTITY()/@@IDENTITY,
 ' IDENTITY(1,1), DELETE/INSERT without FROM/INTO, [dbo]. and ON [PRIMARY], OBJECT_ID,
-' OBJECT_DEFINITION, INFORMATION_SCHEMA.TABLES/COLUMNS, CONVERT/CAST, N'..' literals, (max).
+' OBJECT_DEFINITION, INFORMATION_SCHEMA.TABLES/COLUMNS, CONVERT/CAST, N'..' literals, (max);
+' text columns of the tables it creates compare with trailing blanks ignored.
 Imports System.Collections.Generic
 Imports System.Text
 
@@ -192,6 +193,7 @@ Friend Module TSqlText
         If toks.Count > 2 AndAlso toks(0).Is_("ALTER") AndAlso toks(1).Is_("TABLE") Then
             toks = New List(Of Tok)(toks)
             BareType(toks, toks.FindIndex(Function(x) x.Is_("ADD")) + 2)
+            TextCollation(toks, toks.FindIndex(Function(x) x.Is_("ADD")) + 2)
         End If
         Dim o As New List(Of String)
         Emit(toks, 0, toks.Count, o)
@@ -332,6 +334,14 @@ Friend Module TSqlText
         If k < l.Count AndAlso l(k).Kind = "q"c AndAlso Text.RegularExpressions.Regex.IsMatch(l(k).Val, "^[A-Za-z]\w*$") Then l(k) = Word(l(k).Val)
     End Sub
 
+    ' A text column compares as on SQL Server, trailing blanks ignored: SQLite's RTRIM collation
+    ' after its type and length.
+    Private Sub TextCollation(l As List(Of Tok), k As Integer)
+        If k < 1 OrElse k >= l.Count OrElse Array.IndexOf({"CHAR", "VARCHAR", "NCHAR", "NVARCHAR", "TEXT"}, l(k).Up) < 0 Then Return
+        If k + 1 < l.Count AndAlso l(k + 1).Text = "(" Then k = Match(l, k + 1)
+        l.InsertRange(k + 1, {Word("COLLATE"), Word("RTRIM")})
+    End Sub
+
     ' CREATE TABLE: an IDENTITY column becomes INTEGER PRIMARY KEY AUTOINCREMENT, and then the
     ' table's own PRIMARY KEY constraint goes.
     Private Function FixCreateTable(toks As List(Of Tok)) As List(Of Tok)
@@ -349,7 +359,7 @@ Friend Module TSqlText
                 r.Add(c(0))
                 For Each w In {"INTEGER", "PRIMARY", "KEY", "AUTOINCREMENT"} : r.Add(Word(w)) : Next
             Else
-                If Not constraint Then BareType(c, 1)
+                If Not constraint Then BareType(c, 1) : TextCollation(c, 1)
                 r.AddRange(c)
             End If
         Next

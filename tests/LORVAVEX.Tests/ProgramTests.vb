@@ -74,6 +74,28 @@ Public Class ProgramTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SemaforoNotasFactura_SeriesStoredWithoutTheBlank_OpensTheNoteOfTheDocumentAndSavesIt()
+        SqlHelper.ExecuteNonQuery("SET IDENTITY_INSERT dbCONF_BLOQ ON; INSERT INTO dbCONF_BLOQ (CVE_BLOQ, DES_BLOQ) VALUES (9101, 'eFact_Folios'); INSERT INTO dbCONF_BLOQ (CVE_BLOQ, DES_BLOQ) VALUES (9102, 'Facturas A')", cs)
+        SqlHelper.ExecuteNonQuery("CREATE TABLE dbENC9101 (NUM_DOC int, SERIES varchar(10), OPERATIONTYPE int, ACTIVE bit, BOOKID int); INSERT INTO dbENC9101 VALUES (1, 'A', 1, 1, 9102)", cs)
+        SqlHelper.ExecuteNonQuery("CREATE TABLE dbENC9102 (NUM_DOC int, NOTA varchar(200)); INSERT INTO dbENC9102 (NUM_DOC) VALUES (3); INSERT INTO dbENC9102 (NUM_DOC) VALUES (4)", cs)
+        Using watcher As New DialogWatcher
+            watcher.Handlers("xEBN180021") = Sub(f)
+                                                 Dim note As MINETRA.WinForms.eBook.Forms.xEBN180021 = CType(f, MINETRA.WinForms.eBook.Forms.xEBN180021)
+                                                 Assert.Equal(3, note.Num_Doc)
+                                                 note.NoteTextBox.Text = "Pagar el viernes"
+                                                 note.AceptarButton.PerformClick()
+                                             End Sub
+            Dim options As New MenuOptions("SEMANOTAFACTURA")
+            options.ParameterList.AddRange({"A", "3"})
+            options.PerformOption()
+            Assert.Equal({"xEBN180021"}, watcher.Dialogs)
+            Assert.Empty(watcher.Messages)
+        End Using
+        Assert.Equal("Pagar el viernes", SqlHelper.ExecuteScalar("SELECT NOTA FROM dbENC9102 WHERE NUM_DOC = 3", cs))
+        Assert.True(IsDBNull(SqlHelper.ExecuteScalar("SELECT NOTA FROM dbENC9102 WHERE NUM_DOC = 4", cs)))
+    End Sub
+
     Private Shared Function run(code As String, ParamArray parameters As String()) As List(Of String)
         Using watcher As New DialogWatcher
             watcher.Answer = DialogResult.Yes

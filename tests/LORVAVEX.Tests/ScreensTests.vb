@@ -46,15 +46,4 @@ Public Class ScreensTests
         Assert.Equal("dos", row("b"))
     End Sub
 
-    <Fact>
-    Public Sub InvoiceNote_SaveNoteLeavesTheNoteOnTheDocument()
-        SqlHelper.ExecuteNonQuery("CREATE TABLE dbENC90 (NUM_DOC int, NOTA varchar(200)); INSERT INTO dbENC90 (NUM_DOC) VALUES (7); INSERT INTO dbENC90 (NUM_DOC) VALUES (8)", cs)
-        Using frm As New xEBN180021("dbENC90", 7)
-            frm.NoteTextBox.Text = "Pagar el viernes"
-            frm.SaveNote()
-        End Using
-        Assert.Equal("Pagar el viernes", SqlHelper.ExecuteScalar("SELECT NOTA FROM dbENC90 WHERE NUM_DOC = 7", cs))
-        Assert.True(IsDBNull(SqlHelper.ExecuteScalar("SELECT NOTA FROM dbENC90 WHERE NUM_DOC = 8", cs)))
-    End Sub
-
 End Class
