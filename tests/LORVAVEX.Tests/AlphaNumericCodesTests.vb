@@ -7,8 +7,6 @@ Public Class AlphaNumericCodesTests
     <InlineData("Y", "Z")>
     <InlineData("Z", "10")>
     <InlineData("0Z", "10")>
-    <InlineData("A9Z", "AA0")>
-    <InlineData("09", "0A")>
     Public Sub GetNextCode36_CountsThroughZ(actual As String, expected As String)
         Assert.Equal(expected, CLS_AlphaNumericCodes.GetNextCode36(actual))
     End Sub

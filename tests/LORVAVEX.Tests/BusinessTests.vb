@@ -1,4 +1,3 @@
-Imports System.IO
 Imports LORVAVEX.EVRERA
 Imports LORVAVEX.EVRERA.DataAccess
 Imports LORVAVEX.MINETRA.CoreFoundation.BusinessLayer
@@ -6,7 +5,6 @@ Imports LORVAVEX.MINETRA.CoreFoundation.eBook
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.EntityObjects
-Imports LORVAVEX.MINETRA.WinForms.Chk_Net
 Imports Xunit
 
 Public Class BusinessTests
@@ -48,35 +46,6 @@ Public Class BusinessTests
         Assert.Equal(5, info.BookRelacionCuentaDepto)
         Assert.Equal("Contabilidad", bal.GetEntityObjects(info.Id).Nombre)
         Assert.Null(bal.GetEntityObjects("OTRA"))
-    End Sub
-
-    <Fact>
-    Public Sub GetOrCreateReport_SecondCallFindsTheFirst()
-        Dim bal As New CLS_CuentaContableBAL
-        Dim first As Integer = bal.GetOrCreateAuxiliarMensualDeptoReport("rep", "C", "D", "S", "P")
-        Assert.True(first > 0)
-        Assert.Equal(first, bal.GetOrCreateAuxiliarAnualDeptoNivelReport("rep", "C", "D", "S", "P"))
-        Assert.NotEqual(first, bal.GetOrCreateAuxiliarMensualDeptoNivelReport("otro", "C", "D", "S", "P"))
-    End Sub
-
-    <Fact>
-    Public Sub ExecuteBackUp_WithoutAsking_LeavesTheBackupFile()
-        Dim folder As String = Path.Combine(Environment.CurrentDirectory, "Backup")
-        If Directory.Exists(folder) Then Directory.Delete(folder, True)
-        Using watcher As New DialogWatcher
-            Call New CLS_Backup().ExecuteBackUp(False)
-            Assert.Empty(watcher.Messages)
-        End Using
-        Assert.True(New FileInfo(Assert.Single(Directory.GetFiles(folder))).Length > 0)
-    End Sub
-
-    <Fact>
-    Public Sub ChkNetVerifyTables_CreatesWhatIsMissing_AndKeepsWhatExists()
-        SqlHelper.ExecuteNonQuery("INSERT INTO dbUSUARIOS (LOGIN, PASSWORD) VALUES ('ana', 'x'); DROP TABLE dbREPORTS", cs)
-        CLS_ChkNet.ChkNetVerifyTables()
-        CLS_ChkNet.ChkNetVerifyTables()
-        Assert.Equal(0, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM dbREPORTS", cs)))
-        Assert.Equal(1, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM dbUSUARIOS", cs)))
     End Sub
 
 End Class

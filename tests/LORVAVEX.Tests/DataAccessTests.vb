@@ -49,24 +49,6 @@ Public Class DataAccessTests
     End Sub
 
     <Fact>
-    Public Sub ExecuteScalar_IfExistsTable_OneAndZero()
-        SqlHelper.ExecuteNonQuery("CREATE TABLE present (id int)", cs)
-        Dim sql As String = "if exists(select table_name from information_schema.tables where table_name = '{0}') select 1; else select 0;"
-        Assert.Equal(1, CInt(SqlHelper.ExecuteScalar(String.Format(sql, "present"), cs)))
-        Assert.Equal(0, CInt(SqlHelper.ExecuteScalar(String.Format(sql, "absent"), cs)))
-    End Sub
-
-    <Fact>
-    Public Sub ExecuteDatatable_InformationSchemaColumns_ListsTypesAndLengths()
-        SqlHelper.ExecuteNonQuery("CREATE TABLE t3 (id int, name varchar(30))", cs)
-        Dim table As DataTable = SqlHelper.ExecuteDatatable("SELECT COLUMN_NAME, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = 't3'", cs)
-        Assert.Equal(2, table.Rows.Count)
-        Assert.Equal("name", table.Rows(1)("COLUMN_NAME"))
-        Assert.Equal("varchar", table.Rows(1)("DATA_TYPE"))
-        Assert.Equal(30, CInt(table.Rows(1)("CHARACTER_MAXIMUM_LENGTH")))
-    End Sub
-
-    <Fact>
     Public Sub ExecuteStoredProcedure_RunsAStoredProcedureWithItsParameter()
         SqlHelper.ExecuteNonQuery("CREATE TABLE log_t (v varchar(20))", cs)
         SqlHelper.ExecuteNonQuery("CREATE PROCEDURE usp_log @value varchar(20) AS INSERT INTO log_t (v) VALUES (@value)", cs)

@@ -73,6 +73,15 @@ Public Class DateFieldTests
     End Sub
 
     <Fact>
+    Public Sub EmptiedEditor_LeavesTheFieldEmpty()
+        Host(0)
+        Type(ctrl.dtpField, "3/1/2020 2:30 PM")
+        Type(ctrl.dtpField, "")
+        Assert.Equal("", ctrl.EditValue)
+        Assert.Equal(#3/1/2020 2:30:00 PM#, ctrl.dtpField.TempDateTime)
+    End Sub
+
+    <Fact>
     Public Sub InitDefaultValue_TakesTheDateFromTheQueryStringAndTheTable()
         Host(1)
         ctrl.InitDefaultValue("&OTRO=1&fec_alta=03/14/2020&X=2")

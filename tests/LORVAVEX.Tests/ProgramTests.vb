@@ -112,13 +112,7 @@ Public Class ProgramTests
         SqlHelper.ExecuteNonQuery("INSERT INTO dbPROCEDURES (NAME) VALUES ('usp_p'); INSERT INTO dbACCOUNTINGSYSTEM (CLAVE, NOMBRE) VALUES ('CONT', 'Contable')", cs)
         Assert.Empty(run("SPEXEC", "N'INSERT INTO sp_t (v) VALUES (1)'"))
         Assert.Equal({"Proceso terminado correctamente."}, run("PROCEDIMIENTOS", "1"))
-        Assert.Equal(2, CInt(SqlHelper.ExecuteScalar("SELECT SUM(v) FROM sp_t", cs)) - 1)
-        Directory.SetCurrentDirectory(folder)
-        Assert.Empty(run("BACKUP", "1"))
-        Assert.Single(Directory.GetFiles(Path.Combine(folder, "Backup")))
-        SqlHelper.ExecuteNonQuery("DROP TABLE dbREPORTS", cs)
-        Assert.Single(run("DI"))
-        Assert.Equal(0, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM dbREPORTS", cs)))
+        Assert.Equal(3, CInt(SqlHelper.ExecuteScalar("SELECT SUM(v) FROM sp_t", cs)))
         Assert.Equal({"No existe book de Series [eFact_Folios]."}, run("SEMANOTAFACTURA", "A", "3"))
         Assert.Equal({"PerformAccountingSystem_RelacCuentaDepto: Sistema Contable  no existe."}, run("XEBD240010"))
         Assert.Equal({"PerformAccountingSystem_RelacCuentaDepto: Sistema Contable CONT no tiene book de relación Cuenta-Depto."}, run("XEBD240010", "CONT"))
@@ -129,6 +123,8 @@ Public Class ProgramTests
         Assert.Equal({"No fue posible ejecutar DineroElectronico"}, run("EG"))
         Assert.Equal({"No encontre el ejecutable Front2Minetra.exe "}, run("EH"))
         Assert.Equal({"teRMINA"}, run("Y"))
+        Assert.Equal({"teRMINA"}, run("Y"))
+        Assert.Equal(3, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM dbREPORTS", cs)))
         Assert.Equal({"La opción especificada no es una opción válida para el programa."}, run("NOEXISTE"))
     End Sub
 

@@ -20,6 +20,7 @@ Public Class ScreensTests
     Public Sub GeneralConfiguration_SavesTheClientName()
         Using frm As New xESC320010
             frm.Show()
+            Assert.Equal("xESC320010", frm.FormNameBarStaticItem.Caption)
             frm.ClientNameTextBox.Text = "ACME"
             frm.SaveButton.PerformClick()
             Assert.Equal(DialogResult.OK, frm.DialogResult)

@@ -227,9 +227,14 @@ Namespace eBook
 
           If Not m_objField Is Nothing Then
             With dtpField
-              ' The last picked value is kept so that a date typed later reuses its time of day.
-              dtpField.TempDateTime = .Value
-              txtField.Text = IIf(m_objField.HourType = False, CDate(.Value).ToShortDateString, CDate(.Value).ToShortTimeString)
+              ' With no value the text is emptied and the last picked value is kept, so that a
+              ' date typed later reuses its time of day.
+              If dtpField.EditValue IsNot Nothing Then
+                dtpField.TempDateTime = .Value
+                txtField.Text = IIf(m_objField.HourType = False, CDate(.Value).ToShortDateString, CDate(.Value).ToShortTimeString)
+              Else
+                txtField.Text = String.Empty
+              End If
             End With
 
           End If

@@ -14,6 +14,7 @@ Public Class xESC320010
     Friend WithEvents SaveButton As New Button With {.Text = "Guardar", .Dock = DockStyle.Top}
 
     Public Sub New()
+        Name = "xESC320010"
         Text = "Configuración general"
         ClientPanel.Controls.AddRange(New Control() {SaveButton, ClientNameTextBox, ClientNameLabel})
     End Sub
