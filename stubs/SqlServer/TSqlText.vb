@@ -192,8 +192,9 @@ Friend Module TSqlText
         If toks.Count > 2 AndAlso toks(0).Is_("CREATE") AndAlso toks(1).Is_("TABLE") Then toks = FixCreateTable(toks)
         If toks.Count > 2 AndAlso toks(0).Is_("ALTER") AndAlso toks(1).Is_("TABLE") Then
             toks = New List(Of Tok)(toks)
-            BareType(toks, toks.FindIndex(Function(x) x.Is_("ADD")) + 2)
-            TextCollation(toks, toks.FindIndex(Function(x) x.Is_("ADD")) + 2)
+            Dim typeAt = toks.FindIndex(Function(x) x.Is_("ADD")) + 2
+            BareType(toks, typeAt)
+            TextCollation(toks, typeAt)
         End If
         Dim o As New List(Of String)
         Emit(toks, 0, toks.Count, o)
