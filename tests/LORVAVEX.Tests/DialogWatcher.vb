@@ -4,7 +4,9 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Test helper: while it lives, closes every modal window that opens on the test's thread,
 ''' recording the text of message boxes and the type of other dialogs. A handler given for a
-''' dialog type works the dialog instead of closing it.
+''' dialog type works the dialog instead of closing it; it runs with no SynchronizationContext,
+''' as under Mono a WCF call (the mail screens ask the configuration service) made on a thread
+''' whose context is WinForms' at times never returns and ends in a time-out.
 ''' </summary>
 Public Class DialogWatcher
     Implements IDisposable
@@ -32,7 +34,13 @@ Public Class DialogWatcher
                 f.DialogResult = Answer
             ElseIf Handlers.ContainsKey(f.GetType().Name) Then
                 Dialogs.Add(f.GetType().Name)
-                Handlers(f.GetType().Name)(f)
+                Dim context As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+                Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+                Try
+                    Handlers(f.GetType().Name)(f)
+                Finally
+                    Threading.SynchronizationContext.SetSynchronizationContext(context)
+                End Try
             Else
                 Dialogs.Add(f.GetType().Name)
                 f.Close()
