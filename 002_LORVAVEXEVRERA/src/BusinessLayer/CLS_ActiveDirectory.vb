@@ -207,7 +207,7 @@ Public Class CLS_ActiveDirectory
             context = New DirectoryContext(DirectoryContextType.Domain, domainName)
 
             ' obtiene el dominio donde se alcjara 
-            domain = Domain.GetDomain(New DirectoryContext(DirectoryContextType.Domain))
+            domain = Domain.GetDomain(context)
 
             ' crea el contexto de los objetos principales  
 
