@@ -236,13 +236,26 @@ Namespace System.DirectoryServices.AccountManagement
             m_Filter = queryFilter
         End Sub
 
-        Public Function FindAll() As List(Of UserPrincipal)
-            Return m_Filter.Context.FindUsers(Nothing)
+        Public Function FindAll() As PrincipalSearchResult(Of UserPrincipal)
+            Return New PrincipalSearchResult(Of UserPrincipal)(m_Filter.Context.FindUsers(Nothing))
         End Function
 
         Public Function FindOne() As UserPrincipal
             Return m_Filter.Context.FindUsers(Nothing).FirstOrDefault()
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    ''' <summary>The users FindAll found; the caller disposes it.</summary>
+    Public Class PrincipalSearchResult(Of T)
+        Inherits List(Of T)
+        Implements IDisposable
+
+        Public Sub New(found As IEnumerable(Of T))
+            MyBase.New(found)
+        End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub

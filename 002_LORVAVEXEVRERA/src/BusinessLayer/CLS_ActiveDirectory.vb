@@ -160,10 +160,13 @@ Public Class CLS_ActiveDirectory
     Private Shared Function GetAllUsersInfo(Context As PrincipalContext) As List(Of CLS_ADUser_Info)
         Using searcher As New PrincipalSearcher(New UserPrincipal(Context))
             Dim list As New List(Of CLS_ADUser_Info)
-            For Each result As UserPrincipal In searcher.FindAll()
-                ' Results that are not user objects add Nothing, so list entries can be Nothing.
-                list.Add(GetUserInfo(result))
-            Next
+            Using results = searcher.FindAll()
+                For Each result As UserPrincipal In results
+                    ' Results that are not user objects add Nothing, so list entries can be Nothing.
+                    list.Add(GetUserInfo(result))
+                    result.Dispose()
+                Next
+            End Using
             Return list
         End Using
     End Function
@@ -230,6 +233,11 @@ Public Class CLS_ActiveDirectory
             domainAvailability.domainName = domainName
             domainAvailability.available = False
             domainAvailability.errorMessage = e.Message
+        Finally
+            srch?.Dispose()
+            usrprin?.Dispose()
+            domCtx?.Dispose()
+            domain?.Dispose()
         End Try
 
         Return domainAvailability
