@@ -51,11 +51,12 @@ Public Class UpdaterCatalogueTests
     End Sub
 
     <Fact>
-    Public Sub GetModule_FindsTheProductIgnoringCase()
+    Public Sub GetModule_FindsTheProductIgnoringCase_ElseNothing()
         Dim m = CLS_Funciones.GetModule(site.Installation, "lorvavex")
         Assert.Equal("LORVAVEX " & site.ExeVersion, m.Name & " " & m.Version)
         Assert.Equal("LORVAVEX.exe", Assert.Single(m.Executables).Name)
         Assert.Empty(m.Files)
+        Assert.Null(CLS_Funciones.GetModule(site.Installation, "Nope"))
     End Sub
 
 End Class

@@ -38,14 +38,15 @@ Namespace MinetraUpdaterCore.Classes
             Return modules
         End Function
         ''' <summary>
-        ''' Looks the product up ignoring case. Unlike GetModules, Files stays as the empty list the
-        ''' constructor creates.
+        ''' Looks the product up ignoring case; Nothing when the product list lacks it. Unlike
+        ''' GetModules, Files stays as the empty list the constructor creates.
         ''' </summary>
         Public Shared Function GetModule(ByVal installationPath As String, ByVal moduleName As String) As [Module]
             Dim dirModule As Object = New DirectoryInfo(installationPath)
             Dim filesExecModule() As FileInfo = dirModule.GetFiles("*.exe")
             Dim mod_CHK As New Business.VerifyModules.CheckUpdateProductsFile()
             Dim item As Object = mod_CHK.GetProducts.Find(Function(x) x.Name.Equals(moduleName, StringComparison.OrdinalIgnoreCase))
+            If item Is Nothing Then Return Nothing
             ' Builds the path from item.Name, so the casing stored in the product list is used,
             ' not moduleName's.
             Dim moduleInDiskInfo As Object = FileVersionInfo.GetVersionInfo(New FileInfo(Path.Combine(installationPath, String.Format("{0}.exe", item.Name))).FullName)
