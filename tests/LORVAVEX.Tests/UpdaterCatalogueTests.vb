@@ -24,6 +24,18 @@ Public Class UpdaterCatalogueTests
     End Sub
 
     <Fact>
+    Public Sub GetProducts_ReadsTheCopyOfTheLastDownloadWhileTheSiteIsDown()
+        Dim check As New CheckUpdateProductsFile()
+        Dim before = Names(check.GetProducts(), Function(p) p.Name & " " & p.Version)
+        site.Site.Stop()
+        Try
+            Assert.Equal(before, Names(check.GetProducts(), Function(p) p.Name & " " & p.Version))
+        Finally
+            site.Site.Start(site.Site.DataFolder)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GetProduct_MatchesNameIgnoringCaseAndExactVersion_ElseNothing()
         Dim check As New CheckUpdateProductsFile()
         Dim found = check.GetProduct(New [Module] With {.Name = "lorvavex", .Version = site.ExeVersion})

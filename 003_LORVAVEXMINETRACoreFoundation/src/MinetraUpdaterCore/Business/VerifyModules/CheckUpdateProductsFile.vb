@@ -33,7 +33,7 @@ Public Class CheckUpdateProductsFile : Inherits CheckProductsBase
                 Try
                     ' A failed download is only logged; any previous copy at FileFullName is then
                     ' read instead.
-                    client.DownloadFile(UrlFile, FileFullName)
+                    File.WriteAllBytes(FileFullName, client.DownloadData(UrlFile))
                 Catch ex As Exception
                     FileLog.Save($"Download Productos: {ex.Message} | {UrlFile} | {FileFullName}")
                 End Try
@@ -68,7 +68,7 @@ Public Class CheckUpdateProductsFile : Inherits CheckProductsBase
 
         Using client = New WebClient()
             Try
-                client.DownloadFile(UrlFile, FileFullName)
+                File.WriteAllBytes(FileFullName, client.DownloadData(UrlFile))
             Catch ex As Exception
                 FileLog.Save($"Download Productos: {ex.Message} | {UrlFile} | {FileFullName}")
             End Try
@@ -99,7 +99,7 @@ Public Class CheckUpdateProductsFile : Inherits CheckProductsBase
 
         Using client = New WebClient()
             Try
-                client.DownloadFile(UrlFile, FileFullName)
+                File.WriteAllBytes(FileFullName, client.DownloadData(UrlFile))
             Catch ex As Exception
                 FileLog.Save($"Download Productos: {ex.Message} | {UrlFile} | {FileFullName}")
             End Try
