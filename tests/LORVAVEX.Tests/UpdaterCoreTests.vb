@@ -50,6 +50,22 @@ Public Class UpdaterCoreTests
     End Sub
 
     <Fact>
+    Public Sub EventLogs_WritesTheEntryInItsLog()
+        ' Mono's own event log, kept in files under the folder that MONO_EVENTLOG_TYPE names.
+        Dim folder = Path.Combine(Path.GetTempPath(), "events" & Guid.NewGuid().ToString("N"))
+        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & folder)
+        Try
+            EventLogs.Save("Actualizado", EventLogEntryType.Information)
+            Using log As New EventLog("Properties.Resources.EventRegisterName")
+                Assert.Equal("Actualizado", Assert.Single(log.Entries.Cast(Of EventLogEntry)).Message)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", Nothing)
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BaseMonitor_StartsFromWaitingOrUpdate_AndEndsInWaitingOrStoped()
         Dim m As New Monitor()
         m.MonitorStatus = ProcessStatus.STOPED

@@ -11,7 +11,7 @@ Namespace MinetraUpdaterCore.Classes.Logs
             Try
                 Dim source = "Properties.Resources.EventSourceName"
                 If Not EventLog.SourceExists(source) Then
-                    EventLog.CreateEventSource(source, source)
+                    EventLog.CreateEventSource(source, "Properties.Resources.EventRegisterName")
                 End If
                 Dim logWriter As New EventLog("Properties.Resources.EventRegisterName") With {
                    .Source = "Properties.Resources.EventSourceName",
