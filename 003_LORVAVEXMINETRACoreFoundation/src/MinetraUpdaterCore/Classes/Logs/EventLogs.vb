@@ -13,11 +13,12 @@ Namespace MinetraUpdaterCore.Classes.Logs
                 If Not EventLog.SourceExists(source) Then
                     EventLog.CreateEventSource(source, "Properties.Resources.EventRegisterName")
                 End If
-                Dim logWriter As New EventLog("Properties.Resources.EventRegisterName") With {
+                Using logWriter As New EventLog("Properties.Resources.EventRegisterName") With {
                    .Source = "Properties.Resources.EventSourceName",
                    .Log = "Properties.Resources.EventRegisterName"
                }
-                logWriter.WriteEntry(msg, EntryType)
+                    logWriter.WriteEntry(msg, EntryType)
+                End Using
             Catch ex As Exception
                 ' EntryType is appended so the file entry still shows the intended severity.
                 FileLog.Save($"Error al escribir en registro de eventos de windows. {ex.Message} | {EntryType}")
