@@ -76,12 +76,14 @@ Public Class Instances
                 Dim directoryInfo As DirectoryInfo = New DirectoryInfo(directorioPath)
                 ' Includes both explicit and inherited rules. Any failure, such as being unable to
                 ' read the ACL, yields False.
-                Dim rules As AuthorizationRuleCollection = directoryInfo.GetAccessControl().GetAccessRules(True, True, GetType(System.Security.Principal.NTAccount))
+                Dim user As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
+                Dim rules As AuthorizationRuleCollection = directoryInfo.GetAccessControl().GetAccessRules(True, True, GetType(System.Security.Principal.SecurityIdentifier))
                 For Each rule As FileSystemAccessRule In rules
                     ' Every bit of Write must be present, so a rule granting only WriteData does
-                    ' not count. The first matching rule of any account returns True.
-                    If (rule.FileSystemRights And FileSystemRights.Write) = FileSystemRights.Write Then
-                        Return True
+                    ' not count. The first matching rule of the current user or one of its groups
+                    ' decides: True if it allows, False if it denies.
+                    If (rule.FileSystemRights And FileSystemRights.Write) = FileSystemRights.Write AndAlso (user.User.Equals(rule.IdentityReference) OrElse user.Groups.Contains(rule.IdentityReference)) Then
+                        Return rule.AccessControlType = AccessControlType.Allow
                     End If
                 Next
                 Return False
