@@ -24,6 +24,18 @@ Public Class UpdaterCatalogueTests
     End Sub
 
     <Fact>
+    Public Sub GetProducts_ReadsTheCopyOfTheLastDownloadWhileTheSiteIsDown()
+        Dim check As New CheckUpdateProductsFile()
+        Dim before = Names(check.GetProducts(), Function(p) p.Name & " " & p.Version)
+        site.Site.Stop()
+        Try
+            Assert.Equal(before, Names(check.GetProducts(), Function(p) p.Name & " " & p.Version))
+        Finally
+            site.Site.Start(site.Site.DataFolder)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GetProduct_MatchesNameIgnoringCaseAndExactVersion_ElseNothing()
         Dim check As New CheckUpdateProductsFile()
         Dim found = check.GetProduct(New [Module] With {.Name = "lorvavex", .Version = site.ExeVersion})
@@ -51,11 +63,12 @@ Public Class UpdaterCatalogueTests
     End Sub
 
     <Fact>
-    Public Sub GetModule_FindsTheProductIgnoringCase()
+    Public Sub GetModule_FindsTheProductIgnoringCase_ElseNothing()
         Dim m = CLS_Funciones.GetModule(site.Installation, "lorvavex")
         Assert.Equal("LORVAVEX " & site.ExeVersion, m.Name & " " & m.Version)
         Assert.Equal("LORVAVEX.exe", Assert.Single(m.Executables).Name)
         Assert.Empty(m.Files)
+        Assert.Null(CLS_Funciones.GetModule(site.Installation, "Nope"))
     End Sub
 
 End Class
