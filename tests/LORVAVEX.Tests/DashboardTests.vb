@@ -77,17 +77,18 @@ Public Class DashboardTests
     End Sub
 
     <Fact>
-    Public Sub GetParametersValue_ReadsUserMinetraLiteralAndClickedColumn()
-        SqlHelper.ExecuteNonQuery("INSERT INTO dbBUTTONS (PROGRAMNAME, SECTIONNAME, IDCONFIGURACION, CODE, PROMPT, PROCESSTYPE, EXEPARAMETERS) VALUES ('xEBD460010', 'Minetra_Dashboard', @id, 'P1', 'Proceso', 0, '&USR A1 TIPO=""X"" COD=&CODIGO')",
+    Public Sub GetParametersValue_ReadsUserMinetraLiteralAndClickedColumns()
+        SqlHelper.ExecuteNonQuery("INSERT INTO dbBUTTONS (PROGRAMNAME, SECTIONNAME, IDCONFIGURACION, CODE, PROMPT, PROCESSTYPE, EXEPARAMETERS) VALUES ('xEBD460010', 'Minetra_Dashboard', @id, 'P1', 'Proceso', 0, '&USR A1 TIPO=""X"" COD=&CODIGO;&MONTO')",
                                   [GLOBAL].CONFIG.SystemConnectionString, New SqlClient.SqlParameter("@id", info.Id))
         Dim ctl = Show(New CTRL_Dashboard, New Hashtable From {{"Monto", 0}, {"Fecha", Now}, {"Tipo", "A"}})
         ctl.StandartDashboardViewer.PerformItemClick("gridDashboardItem1")
         Dim values = ctl.GetParametersValue(CType(Assert.Single(ctl.ProcessesRibbonPageGroup.ItemLinks).Item.Tag, CLS_ButtonInfo))
-        Assert.Equal(4, values.Count)
+        Assert.Equal(5, values.Count)
         Assert.Equal("ana", values("&USR"))
         Assert.Equal("A1", values("A1"))
         Assert.Equal("X", values("TIPO"))
         Assert.Equal("V1", values("COD"))
+        Assert.Equal(1.0, values("&MONTO"))
     End Sub
 
     <Fact>

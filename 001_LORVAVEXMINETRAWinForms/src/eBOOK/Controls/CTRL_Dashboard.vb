@@ -508,14 +508,14 @@ Partial Public Class CTRL_Dashboard
                                                 End If
                                             End If
                                         Else
-                                            ' A token without "=" is kept only when it contains
+                                            ' A piece without "=" is kept only when it contains
                                             ' "&" and its column value is not empty. Its key keeps
                                             ' the leading "&".
-                                            Dim hasAmp = InStr(strParam, "&") > 0
-                                            strParam = strParam.Replace("&", "")
-                                            Dim paramValue = Me.DataSetSelected?.GetValue(0, strParam)
+                                            Dim hasAmp = InStr(par, "&") > 0
+                                            par = par.Replace("&", "")
+                                            Dim paramValue = Me.DataSetSelected?.GetValue(0, par)
                                             If Not String.IsNullOrEmpty(CStr(paramValue)) And hasAmp Then
-                                                ParamsResult.Add(IIf(hasAmp, String.Format("&{0}", strParam), strParam), paramValue)
+                                                ParamsResult.Add(IIf(hasAmp, String.Format("&{0}", par), par), paramValue)
                                             End If
 
                                         End If
