@@ -706,7 +706,8 @@ Partial Public Class CTRL_Dashboard
     ''' <summary>
     ''' Async Sub, so exceptions are caught here because nothing awaits this handler. The timer is
     ''' stopped first so no tick runs while ReloadDataAsync is awaited. It is restarted only after
-    ''' the grid filters and chart ranges have been put back.
+    ''' the grid filters and chart ranges have been put back, or after an error once its message is
+    ''' closed, the countdown then starting over.
     ''' </summary>
     Private Async Sub ReloadDataTimer_Tick(sender As Object, e As EventArgs) Handles ReloadDataTimer.Tick
         Try
@@ -728,6 +729,8 @@ Partial Public Class CTRL_Dashboard
             Me.ReloadDataTimer.Start()
         Catch ex As Exception
             MessageBox.Show(String.Format("ReloadDataTimer_Tick: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Me.secondsToReload = Me.DashboardInfo.ReloadInterval
+            Me.ReloadDataTimer.Start()
         End Try
     End Sub
 
