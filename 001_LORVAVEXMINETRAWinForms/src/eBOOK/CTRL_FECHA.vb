@@ -306,14 +306,15 @@ Namespace eBook
           If IsDate(txtField.Text.Trim) Then
             Dim SelectedDate As Date = Date.Parse(txtField.Text)
 
-            ' Only the calendar part comes from the typed text. Hour, minute and second are kept
-            ' from TempDateTime, so with TempDateTime at 14:30:00 a typed date becomes that date
-            ' at 14:30:00.
+            ' In a date field only the calendar part comes from the typed text. Hour, minute and
+            ' second are kept from TempDateTime, so with TempDateTime at 14:30:00 a typed date
+            ' becomes that date at 14:30:00. A time field takes the typed time.
             dtpField.TempDateTime = New Date(SelectedDate.Year, SelectedDate.Month, SelectedDate.Day, dtpField.TempDateTime.Hour, dtpField.TempDateTime.Minute, dtpField.TempDateTime.Second)
             If m_objField.HourType = False Then
               dtpField.Value = dtpField.TempDateTime
               txtField.Text = CDate(txtField.Text).ToString("d", System.Windows.Forms.Application.CurrentCulture)
             Else
+              dtpField.TempDateTime = SelectedDate
               dtpField.Value = dtpField.TempDateTime
               txtField.Text = CDate(txtField.Text).ToShortTimeString
             End If
@@ -423,7 +424,7 @@ Namespace eBook
 
             If Not ParameterValues Is Nothing AndAlso ParameterValues.Count > 0 Then
               Dim strValor As Object = GetParameterValue(ParameterValues)
-              If Not strValor Is Nothing Then
+              If Not strValor Is Nothing AndAlso IsDate(strValor) Then
                 dtpField.Value = CDate(strValor)
                 If .HourType = False Then
                   If IsDate(strValor) Then
