@@ -295,7 +295,7 @@ Public Class xEBC840020
                 Return False
             End If
 
-            If RelationTypeComboBoxEdit.SelectedIndex = 1 AndAlso RelationTypeComboBoxEdit.SelectedIndex < 0 Then
+            If PageTypeComboBoxEdit.SelectedIndex = 0 AndAlso RelationTypeComboBoxEdit.SelectedIndex < 0 Then
                 MessageBox.Show("Debe especificar el tipo de relación a utilizar para este book.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 RelationTypeComboBoxEdit.Focus()
                 Return False
@@ -308,7 +308,7 @@ Public Class xEBC840020
             End If
 
             ' For a query tab, every report or dashboard variable must have exactly one relation.
-            ' Only the count is compared.
+            ' Only the count is compared. Another report type has no variables to compare.
             If PageTypeComboBoxEdit.SelectedIndex = 1 Then
                 Dim vars As Object = Nothing
                 Select Case Me.IntegratorPageInfo.ReportType
@@ -324,7 +324,7 @@ Public Class xEBC840020
                         'Extension
                 End Select
 
-                If vars.Count <> FieldRelationsGridView.DataRowCount Then
+                If vars IsNot Nothing AndAlso vars.Count <> FieldRelationsGridView.DataRowCount Then
                     MessageBox.Show("Se deben relacionar todos los parámetros", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Return False
                 End If
