@@ -1,8 +1,9 @@
 ' Stand-in for the Crystal Reports engine and WinForms viewer, written for LORVAVEX from its callers
 ' (001 eBOOK/Controls/CTRL_CrystalReportViewer and CoreFoundation's CLS_ReportBAL.LoadRPT). It renders
-' nothing: a ReportDocument keeps the loaded .rpt path and its parameter values; Export writes a plain
-' text file at DiskFileName naming the report and those values; the viewer is a control holding a
-' ToolStrip and a text of the report; PrintReport records the job in StandInPrinter.PrintedJobs.
+' nothing: a ReportDocument keeps the loaded .rpt path and its parameter values until Close; Export
+' writes a plain text file at DiskFileName naming the report and those values; the viewer is a control
+' holding a ToolStrip and a text of the report; PrintReport records the job in
+' StandInPrinter.PrintedJobs.
 Imports System.IO
 Imports System.Windows.Forms
 Imports CrystalDecisions.Shared
@@ -50,6 +51,8 @@ End Namespace
 
 Namespace CrystalDecisions.CrystalReports.Engine
     Public Class ReportDocument
+        Inherits System.ComponentModel.Component
+
         Private ReadOnly Values As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Public ReadOnly Property ExportOptions As New ExportOptions
         ''' <summary>Path of the loaded .rpt; Nothing until Load.</summary>
@@ -66,6 +69,12 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Public Sub Load(ByVal filename As String)
             If Not File.Exists(filename) Then Throw New IOException("Load report failed: " & filename)
             _FileName = filename
+            Values.Clear()
+        End Sub
+
+        ''' <summary>Closes the report: it holds none until loaded again.</summary>
+        Public Sub Close()
+            _FileName = Nothing
             Values.Clear()
         End Sub
 

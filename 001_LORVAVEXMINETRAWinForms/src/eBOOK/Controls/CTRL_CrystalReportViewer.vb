@@ -221,9 +221,14 @@ Public Class CTRL_CrystalReportViewer
                         Answers.Add(rel.FieldName, If(value, DBNull.Value))
                     Next
 
+                    ' The replaced document is closed once the viewer shows the new one, which
+                    ' releases its print job.
+                    Dim previousDoc = ReportDoc
                     ReportDoc = CLS_ReportBAL.LoadRPT(RPTFilePath, Answers, CONFIG.SystemConnectionString)
                     ReportViewer.ReportSource = ReportDoc
                     ReportViewer.Refresh()
+                    previousDoc.Close()
+                    previousDoc.Dispose()
 
                 End If
             Catch ex As Exception
@@ -400,8 +405,7 @@ Public Class CTRL_CrystalReportViewer
     End Sub
 
     ''' <summary>
-    ''' Errors are reported here and not rethrown. After a failed export the calling handler carries
-    ''' on.
+    ''' Errors are thrown to the calling handler, which shows them and stops there.
     ''' </summary>
     Private Sub ExportReport(ByVal ExportFormat As ExportFormatType, ByVal FileName As String)
         Try
@@ -419,12 +423,12 @@ Public Class CTRL_CrystalReportViewer
             End With
             RPT_Diskfileoptions = Nothing
         Catch ex As Exception
-            MessageBox.Show(String.Format("ExportReportToWord: {0}", ex.Message))
+            Throw New Exception(String.Format("ExportReportToWord: {0}", ex.Message))
         End Try
     End Sub
 
     ''' <summary>
-    ''' Errors are shown here and not rethrown.
+    ''' Errors are thrown to the calling handler, which shows them and opens no file.
     ''' </summary>
     Private Sub ExportReportPDF(ByVal FileName As String)
         Try
@@ -447,7 +451,7 @@ Public Class CTRL_CrystalReportViewer
             End With
             RPT_Diskfileoptions = Nothing
         Catch ex As Exception
-            MessageBox.Show(String.Format("ExportReportPDF: {0}", ex.Message))
+            Throw New Exception(String.Format("ExportReportPDF: {0}", ex.Message))
         End Try
     End Sub
 
