@@ -227,8 +227,8 @@ Public Class CTRL_CrystalReportViewer
                     ReportDoc = CLS_ReportBAL.LoadRPT(RPTFilePath, Answers, CONFIG.SystemConnectionString)
                     ReportViewer.ReportSource = ReportDoc
                     ReportViewer.Refresh()
-                    previousDoc.Close()
-                    previousDoc.Dispose()
+                    previousDoc?.Close()
+                    previousDoc?.Dispose()
 
                 End If
             Catch ex As Exception
