@@ -67,7 +67,9 @@ Friend Class Session
             "CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT '{0}' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, " &
             "COLUMN_DEFAULT, IS_NULLABLE, CASE b WHEN 'integer' THEN 'int' ELSE b END AS DATA_TYPE, " &
             "CASE WHEN b IN ('char','varchar','nchar','nvarchar','binary','varbinary') THEN CASE WHEN instr(t,'(') = 0 THEN 1 ELSE CAST(substr(t, instr(t,'(') + 1) AS INTEGER) END " &
-            "WHEN b IN ('text','image') THEN 2147483647 WHEN b = 'ntext' THEN 1073741823 END AS CHARACTER_MAXIMUM_LENGTH FROM " &
+            "WHEN b IN ('text','image') THEN 2147483647 WHEN b = 'ntext' THEN 1073741823 END AS CHARACTER_MAXIMUM_LENGTH, " &
+            "CASE WHEN b IN ('decimal','numeric') THEN CASE WHEN instr(t,'(') = 0 THEN 18 ELSE CAST(substr(t, instr(t,'(') + 1) AS INTEGER) END END AS NUMERIC_PRECISION, " &
+            "CASE WHEN b IN ('decimal','numeric') THEN CASE WHEN instr(t,',') = 0 THEN 0 ELSE CAST(trim(substr(t, instr(t,',') + 1)) AS INTEGER) END END AS NUMERIC_SCALE FROM " &
             "(SELECT o.name COLLATE NOCASE AS TABLE_NAME, p.name COLLATE NOCASE AS COLUMN_NAME, p.cid + 1 AS ORDINAL_POSITION, p.dflt_value AS COLUMN_DEFAULT, " &
             "CASE WHEN p.""notnull"" OR p.pk THEN 'NO' ELSE 'YES' END AS IS_NULLABLE, p.type AS t, " &
             "lower(trim(CASE WHEN instr(p.type,'(') > 0 THEN substr(p.type, 1, instr(p.type,'(') - 1) ELSE p.type END)) AS b " &

@@ -22,10 +22,10 @@ Public Class VirtualBookTests
         Configuracion.daConfig = New CLS_DATA(cs)
         n = CInt(SqlHelper.ExecuteScalar("INSERT INTO dbCONF_BLOQ (DES_BLOQ, VIRTUAL) VALUES ('Ventas', 1); SELECT SCOPE_IDENTITY()", cs))
         SqlHelper.ExecuteNonQuery("CREATE TABLE dbENCV" & n & " (CVE_ENC int IDENTITY(1,1) NOT NULL PRIMARY KEY, CVE_BLOQ int, NUM_DOC int, FHA_ALTA datetime, USUARIO varchar(50), " &
-            "ESTATUS_ACT int, CONT_ENC int, CLAVE char(10), NOMBRE nvarchar(50), IMPORTE float, SOLOLOCAL varchar(20))", cs)
+            "ESTATUS_ACT int, CONT_ENC int, CLAVE char(10), NOMBRE nvarchar(50), IMPORTE float, PRECIO decimal(12,2), SOLOLOCAL varchar(20))", cs)
         Dim srcDb As String = "src" & Guid.NewGuid().ToString("N").Substring(0, 10), server As String = "127.0.0.1," & Port
         srcCs = "server=" & server & ";database=" & srcDb & ";uid=sa;pwd=p"
-        SqlHelper.ExecuteNonQuery("CREATE TABLE VENTAS (CLAVE char(10), NOMBRE nvarchar(50), IMPORTE float)", srcCs)
+        SqlHelper.ExecuteNonQuery("CREATE TABLE VENTAS (CLAVE char(10), NOMBRE nvarchar(50), IMPORTE float, PRECIO decimal(12,2))", srcCs)
         SqlHelper.ExecuteNonQuery("INSERT INTO dbCONF_TRANSFVIRTUAL (UCVE_BLOQ, USERVIDOR, UUSUARIO, UPASSWORD, UDATABASE, UTABLESCHEMA, UTABLE, UKEYCOL, SERVICE_NAME, PROTOCOLO, PUERTO) " &
             "VALUES (@n, @srv, 'sa', 'p', @db, 'dbo', 'VENTAS', 'CLAVE', 'ORCL', 'TCP', '1521')", cs,
             New SqlParameter("@n", n), New SqlParameter("@srv", server), New SqlParameter("@db", srcDb))
@@ -58,6 +58,11 @@ Public Class VirtualBookTests
         Assert.StartsWith("CREATE PROCEDURE [dbo].[usp_CLS_ACTUALIZA_dbENCV" & n & "]", def)
         Assert.Contains("WHERE RTRIM([CLAVE]) = RTRIM(@CLAVE)", def)
         Assert.Contains("ORIGEN.[IMPORTE]", def)
+        ' A decimal keeps its scale; a source row with NULLs still matches its copy; the source has no CVE_ENC.
+        Assert.Contains("DECLARE @PRECIO decimal(12,2)", def)
+        Assert.Contains("OR (ORIGEN.[PRECIO] IS NULL AND DESTINO.[PRECIO] IS NULL)", def)
+        Assert.Contains("OR (ORIGEN.[NOMBRE] IS NULL AND DESTINO.[NOMBRE] IS NULL)", def)
+        Assert.DoesNotContain("ORIGEN.CVE_ENC", def)
         Assert.DoesNotContain("SOLOLOCAL", def)
         Assert.Equal("usp_CLS_ACTUALIZA_dbENCV" & n, Recorded())
         SqlHelper.ExecuteNonQuery("ALTER TABLE VENTAS ADD SOLOLOCAL varchar(20)", srcCs)

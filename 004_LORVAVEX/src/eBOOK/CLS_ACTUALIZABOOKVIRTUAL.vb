@@ -141,7 +141,7 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
 
 
             ' Get columns information for the table 
-            Configuracion.daConfig.DataAdapter.SelectCommand.CommandText = "SELECT COLUMN_NAME, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = '" + tablaID + "'"
+            Configuracion.daConfig.DataAdapter.SelectCommand.CommandText = "SELECT COLUMN_NAME, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = '" + tablaID + "'"
 
             daCOLS = New DataTable("CAMPOS")
             Configuracion.daConfig.DataAdapter.Fill(daCOLS)
@@ -198,7 +198,8 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
 
                 strDeclaraTemp = ""
                 ' The first local column serves as the marker column: COUNT uses it to detect an
-                ' empty table, and the anti-joins test it for NULL to find rows with no match.
+                ' empty table, and the cursor's anti-join tests it for NULL to find rows with no
+                ' match.
                 colName = daCOLS.Rows(0).Item("COLUMN_NAME").ToString.Trim
 
 
@@ -233,22 +234,23 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
 
                                         ' The explicit COLLATE on the source side keeps SQL Server
                                         ' from raising a collation conflict when linked and local
-                                        ' text columns are compared.
-                                        OldCOLList = OldCOLList + "RTRIM(ORIGEN.[" + drCOL("COLUMN_NAME").ToString.Trim + "]) COLLATE Modern_Spanish_CI_AS = RTRIM(DESTINO.[" + drCOL("COLUMN_NAME").ToString.Trim + "]) AND "
+                                        ' text columns are compared. Two NULLs count as equal.
+                                        OldCOLList = OldCOLList + "(RTRIM(ORIGEN.[" + drCOL("COLUMN_NAME").ToString.Trim + "]) COLLATE Modern_Spanish_CI_AS = RTRIM(DESTINO.[" + drCOL("COLUMN_NAME").ToString.Trim + "]) OR (ORIGEN.[" + drCOL("COLUMN_NAME").ToString.Trim + "] IS NULL AND DESTINO.[" + drCOL("COLUMN_NAME").ToString.Trim + "] IS NULL)) AND "
 
                                     End If
                                 Else
                                     otherColParameters = otherColParameters + "@" + drCOL("COLUMN_NAME").ToString.Trim + ","
                                     NewDocColParameters = NewDocColParameters + "[" + drCOL("COLUMN_NAME").ToString.Trim + "]" + ","
                                     maxLength = 0
-                                    strDeclaraTemp = strDeclaraTemp & "DECLARE @" & drCOL("COLUMN_NAME").ToString.Trim & " " & dataType & Chr(13) & Chr(10)
+                                    ' DECIMAL and NUMERIC keep the column's precision and scale, e.g. "DECIMAL(12,2)".
+                                    strDeclaraTemp = strDeclaraTemp & "DECLARE @" & drCOL("COLUMN_NAME").ToString.Trim & " " & dataType & IIf(UCase(dataType) = "DECIMAL" Or UCase(dataType) = "NUMERIC", "(" & drCOL("NUMERIC_PRECISION") & "," & drCOL("NUMERIC_SCALE") & ")", "") & Chr(13) & Chr(10)
                                     NewDocColList = NewDocColList + "[" + drCOL("COLUMN_NAME").ToString.Trim + "]" + ","
                                     UpdateKeyColParameters = UpdateKeyColParameters + "[" + drCOL("COLUMN_NAME").ToString.Trim + "] = @" + drCOL("COLUMN_NAME").ToString.Trim + ","
 
                                     NewCOLList = NewCOLList + "@" + drCOL("COLUMN_NAME").ToString.Trim + ","
                                     otherColList = otherColList + "ORIGEN.[" + drCOL("COLUMN_NAME").ToString.Trim + "]" + ","
 
-                                    OldCOLList = OldCOLList + "ORIGEN.[" + drCOL("COLUMN_NAME").ToString.Trim + "] " + " = DESTINO.[" + drCOL("COLUMN_NAME").ToString.Trim + "] AND "
+                                    OldCOLList = OldCOLList + "(ORIGEN.[" + drCOL("COLUMN_NAME").ToString.Trim + "] " + " = DESTINO.[" + drCOL("COLUMN_NAME").ToString.Trim + "] OR (ORIGEN.[" + drCOL("COLUMN_NAME").ToString.Trim + "] IS NULL AND DESTINO.[" + drCOL("COLUMN_NAME").ToString.Trim + "] IS NULL)) AND "
                                 End If
                             End If
                         End If
@@ -374,7 +376,7 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
                 strSQL = strSQL & "    ELSE" & vbCrLf
                 strSQL = strSQL & "    BEGIN" & vbCrLf
                 strSQL = strSQL + vbCrLf
-                strSQL = strSQL & "        -- OBTENGO EL NUMERO DE FOLIO PARA EL NUMERO DE DOCUMENTO"
+                strSQL = strSQL & "        -- OBTENGO EL NUMERO DE FOLIO PARA EL NUMERO DE DOCUMENTO" + vbCrLf
                 strSQL = strSQL & vbTab & "SET @nuevofolio = @folioAct" + vbCrLf
                 strSQL = strSQL & "           SELECT @nuevofolio = FOL_ACT FROM dbCONF_BLOQ WHERE CVE_BLOQ = @cve_bloq" + vbCrLf
                 strSQL = strSQL + vbCrLf
@@ -432,10 +434,11 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
 
                 If Proveedor = 1 Then
                     ' This runs after the updates, so changed rows already match. Only local rows
-                    ' absent from the source are deleted.
-                    strSQL = strSQL & "        DELETE " & tablaID & "  FROM " & tablaID & " DESTINO LEFT JOIN #VBTemp ORIGEN ON (" & OldCOLList & ")" & " WHERE ORIGEN." & colName & " IS NULL" & vbCrLf
+                    ' absent from the source are deleted. The source holds only the copied
+                    ' columns, not the marker column, so the test is NOT EXISTS.
+                    strSQL = strSQL & "        DELETE " & tablaID & "  FROM " & tablaID & " DESTINO WHERE NOT EXISTS (SELECT 1 FROM #VBTemp ORIGEN WHERE " & OldCOLList & ")" & vbCrLf
                 Else
-                    strSQL = strSQL & "        DELETE " & tablaID & "  FROM " & tablaID & " DESTINO LEFT JOIN [" & EscapeIdentifier(USERVIDOR) & "].[" & EscapeIdentifier(BDATOS) & "].[" & EscapeIdentifier(ESQUEMA) & "].[" & EscapeIdentifier(TABLA) & "] ORIGEN ON (" & OldCOLList & ")" & " WHERE ORIGEN." & colName & " IS NULL" & vbCrLf
+                    strSQL = strSQL & "        DELETE " & tablaID & "  FROM " & tablaID & " DESTINO WHERE NOT EXISTS (SELECT 1 FROM [" & EscapeIdentifier(USERVIDOR) & "].[" & EscapeIdentifier(BDATOS) & "].[" & EscapeIdentifier(ESQUEMA) & "].[" & EscapeIdentifier(TABLA) & "] ORIGEN WHERE " & OldCOLList & ")" & vbCrLf
                 End If
 
                 strSQL = strSQL & "        SET @borrados = @@ROWCOUNT" + vbCrLf + vbCrLf
@@ -541,8 +544,9 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
     ''' compared as stored in all_tab_columns.
     ''' </summary>
     Private Sub obtenSchemaOrigenOracle(ByVal OwnerOrigen As String, ByVal TablaOrigen As String)
+        Dim OracleConn As Oracle.ManagedDataAccess.Client.OracleConnection = Nothing
         Try
-            Dim OracleConn As New Oracle.ManagedDataAccess.Client.OracleConnection(connString)
+            OracleConn = New Oracle.ManagedDataAccess.Client.OracleConnection(connString)
             OracleConn.Open()
             Dim oCommand As Oracle.ManagedDataAccess.Client.OracleDataAdapter
             Dim oDataSet As DataSet
@@ -552,9 +556,10 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
             oDataSet = New DataSet
             oCommand.Fill(oDataSet, "TablaOrigen")
             dtSchemaOrigen = oDataSet.Tables(0)
-            OracleConn.Close()
         Catch ex As Exception
             MessageBox.Show("Error en la función obtenSchemaOrigen(" & ex.TargetSite.Name.Trim() & "): " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If OracleConn IsNot Nothing Then OracleConn.Close()
         End Try
     End Sub
 
