@@ -150,6 +150,23 @@ Public Class ExcelImportTests
     End Sub
 
     <Fact>
+    Public Sub TemplateWithoutPromptsThenOneWithThem_ShowsItsFields()
+        CreateTemplate(Ventas())
+        SqlHelper.ExecuteNonQuery("DELETE FROM dbENC9001 WHERE ID_DOC = 9001", cs)
+        Dim g As New frmExcelImportCommon
+        g.Show()
+        g.txtTemplate.Text = "Ventas"
+        DoubleClick(g.txtTemplate)
+        Assert.False(g.grpAdditionalInfo.Visible)
+        g.txtTemplate.Text = "Ventas 2"
+        DoubleClick(g.txtTemplate)
+        Assert.True(g.grpAdditionalInfo.Visible)
+        Assert.True(g.txtField1.Visible)
+        Assert.False(g.txtField2.Visible)
+        g.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub ValidateGrid_RefusesEmptyReservedAndRepeatedNames()
         Dim file As String = Ventas()
         CreateTemplate(file)

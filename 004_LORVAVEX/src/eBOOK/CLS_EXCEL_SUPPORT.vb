@@ -330,10 +330,10 @@ Public Class CLS_EXCEL_SUPPORT
             .Filter = "Archivos Excel 97-2003(*.xls)|*.xls|Archivos DBF/Grupo LORVAVEX(*.dbf)|*.dbf"
             .InitialDirectory = sPath
             .FileName = sFile
+            .RestoreDirectory = True
             .ShowDialog()
         End With
         Application.DoEvents()
-        openFileDialog1.RestoreDirectory = True
         Return openFileDialog1.FileName
     End Function
 End Class

@@ -313,6 +313,9 @@ Partial Public Class frmExcelImportCommon
             End If
 
         Catch ex As Exception
+            ' The book is taken only with its partial names, so a failure leaves none chosen.
+            txtBook.Tag = ""
+            MessageBox.Show("Error en funcion BookHelp: " & ex.Message, "Error")
         Finally
             Cursor = Cursors.Default
         End Try
@@ -336,6 +339,9 @@ Partial Public Class frmExcelImportCommon
             End If
 
         Catch ex As Exception
+            ' The template is taken only with its fields, so a failure leaves none chosen.
+            txtTemplate.Tag = ""
+            MessageBox.Show("Error en funcion TemplateHelp: " & ex.Message, "Error")
         Finally
             Cursor = Cursors.Default
         End Try
@@ -410,23 +416,36 @@ Partial Public Class frmExcelImportCommon
                 ' Desplegar/ocultar campos controles
                 If lblField1.Text.Length = 0 Then
                     txtField1.Visible = False
+                Else
+                    txtField1.Visible = True
                 End If
                 If lblField2.Text.Length = 0 Then
                     txtField2.Visible = False
+                Else
+                    txtField2.Visible = True
                 End If
                 If lblField3.Text.Length = 0 Then
                     txtField3.Visible = False
+                Else
+                    txtField3.Visible = True
                 End If
                 If lblField4.Text.Length = 0 Then
                     txtField4.Visible = False
+                Else
+                    txtField4.Visible = True
                 End If
                 If lblField5.Text.Length = 0 Then
                     txtField5.Visible = False
+                Else
+                    txtField5.Visible = True
                 End If
-                ' The whole group is hidden when no prompt was configured.
+                ' The whole group is hidden when no prompt was configured, and shown again when the
+                ' template chosen has one.
                 If lblField1.Text.Length = 0 And lblField2.Text.Length = 0 And lblField3.Text.Length = 0 And _
                     lblField4.Text.Length = 0 And lblField5.Text.Length = 0 Then
                     grpAdditionalInfo.Visible = False
+                Else
+                    grpAdditionalInfo.Visible = True
                 End If
 
             Catch ex As Exception
@@ -455,7 +474,7 @@ Partial Public Class frmExcelImportCommon
                 Dim TypeName As Type = dr(NewField).GetType()
 
                 If TypeName.Equals(Type.GetType("System.String")) Or TypeName.Equals(Type.GetType("System.DateTime")) Then
-                    Ctrl.text = dr(NewField).Trim
+                    Ctrl.text = dr(NewField).ToString.Trim
                     Dim CodeDoc As String = dr("NUM_DOC")
                     Dim TargetDocumentName As String = Ctrl.tag
                 Else
