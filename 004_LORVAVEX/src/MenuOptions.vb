@@ -164,7 +164,11 @@ Public Class MenuOptions
                 If ParameterList.Count = 2 Then
                     params = ParameterList.Item(1).ToString.Trim
                 End If
-                Performsp(ParameterList.Item(0).ToString.Trim, params)
+                If ParameterList.Count > 0 Then
+                    Performsp(ParameterList.Item(0).ToString.Trim, params)
+                Else
+                    MessageBox.Show("No recibí el nombre del procedimiento, favor de verificar.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                End If
             Case "XEBD450010" : PerformAdministracionDashboards()
             Case "XEBD480010" : PerformDiseñadorDashboards()
             Case "XEBW100010" : PerformUpdateMenusProyect()
@@ -178,12 +182,16 @@ Public Class MenuOptions
     End Sub
     Private Sub Performsp(ByVal spname As String, Optional ByVal params As String = "")
         Try
-            Dim sqlConnection As New System.Data.SqlClient.SqlConnection(EVRERA.GLOBAL.CONFIG.SystemConnectionString)
-            Dim cmd As New System.Data.SqlClient.SqlCommand("exec sp_executesql " + spname + " " + params, sqlConnection)
-            sqlConnection.Open()
-            cmd.ExecuteNonQuery()
-            sqlConnection.Close()
+            Using sqlConnection As New System.Data.SqlClient.SqlConnection(EVRERA.GLOBAL.CONFIG.SystemConnectionString),
+                  cmd As New System.Data.SqlClient.SqlCommand(spname, sqlConnection)
+                cmd.CommandType = CommandType.StoredProcedure
+                If params <> "" Then cmd.Parameters.AddWithValue("@params", params)
+                sqlConnection.Open()
+                cmd.ExecuteNonQuery()
+                sqlConnection.Close()
+            End Using
         Catch ex As System.Exception
+            MessageBox.Show("Performsp: " & ex.Message)
         End Try
     End Sub
     Private Sub PerformFront2Minetra()
@@ -345,7 +353,7 @@ Public Class MenuOptions
                     'Invocando al formulario de Notas de Factura
                     Dim oBookDto As CLS_BookInfo = oBLL.GetBook(IDBook)
                     Dim frm As New xEBN180021(oBookDto.HeaderTableName, IdPreFactura)
-                    PerformForm(frm)
+                    frm.ShowDialog()
                     If frm IsNot Nothing AndAlso frm.DialogResult = Windows.Forms.DialogResult.OK Then
                         frm.Num_Doc = IdPreFactura
                         frm.SaveNote()
@@ -508,7 +516,7 @@ Public Class MenuOptions
         If File.Exists(AgendaEXEFile) Then
             Dim proceso As New Process
             Dim Startinfo As New ProcessStartInfo
-            Startinfo.FileName = "AgendaEXE.exe"
+            Startinfo.FileName = AgendaEXEFile
             Startinfo.WorkingDirectory = Environment.CurrentDirectory
             Startinfo.Arguments = String.Format("{0} {1} {2}", gUsuario.Iniciales, gUsuario.Password, "CONFIG")
             proceso.StartInfo = Startinfo
@@ -676,7 +684,7 @@ Public Class MenuOptions
                 frm.SectionName = SystemInfo.Clave
                 frm.TipoDeProceso = "CIERRE"
                 frm.Text = String.Format("Cierre de mes {0}", SystemInfo.Nombre)
-                PerformForm(frm)
+                frm.ShowDialog()
 
             End Using
 
@@ -697,7 +705,7 @@ Public Class MenuOptions
                     frm.SectionName = SystemInfo.Clave
                     frm.TipoDeProceso = "APERTURA"
                     frm.Text = String.Format("Apertura de mes {0}", SystemInfo.Nombre)
-                    PerformForm(frm)
+                    frm.ShowDialog()
 
                 End Using
             End If

@@ -59,7 +59,9 @@ Public Class ProgramTests
             "XESC150011 xESC150011", "XEBD140010 xEBD140010", "XEBD200010 xEBD200010", "ESPIRITBOOKS frmEspiritBooks",
             "XEBD270010 xEBD260010", "XEBD330010 xEBD330010", "XEBD350010 xEBD350010", "IMPBOOK xAsisCheckBiblio",
             "XEBD450010 xEBD450010", "XEBD480010 xEBD480010", "XEBW100010 xEBW100010", "FA EC500010", "FB xEBD600010",
-            "XEBD650010 xEBD650010", "A xESC320010", "Z frmGrabaCampo 10 A", "SEMAINTEGRADOR xEBC850010 5"}
+            "XEBD650010 xEBD650010", "A xESC320010", "Z frmGrabaCampo 10 A", "SEMAINTEGRADOR xEBC850010 5", "APM xEBD220010 1",
+            "CM xEBD220010 1"}
+        SqlHelper.ExecuteNonQuery("INSERT INTO dbACCOUNTINGSYSTEM (CLAVE, NOMBRE) VALUES ('CONT', 'Contable')", cs)
         Using watcher As New DialogWatcher, parent As New MINETRA.WinForms.MinetraMainMenuRibbonMDIForm
             watcher.Answer = DialogResult.Yes
             parent.Show()
@@ -79,14 +81,15 @@ Public Class ProgramTests
         SqlHelper.ExecuteNonQuery("SET IDENTITY_INSERT dbCONF_BLOQ ON; INSERT INTO dbCONF_BLOQ (CVE_BLOQ, DES_BLOQ) VALUES (9101, 'eFact_Folios'); INSERT INTO dbCONF_BLOQ (CVE_BLOQ, DES_BLOQ) VALUES (9102, 'Facturas A')", cs)
         SqlHelper.ExecuteNonQuery("CREATE TABLE dbENC9101 (NUM_DOC int, SERIES varchar(10), OPERATIONTYPE int, ACTIVE bit, BOOKID int); INSERT INTO dbENC9101 VALUES (1, 'A', 1, 1, 9102)", cs)
         SqlHelper.ExecuteNonQuery("CREATE TABLE dbENC9102 (NUM_DOC int, NOTA varchar(200)); INSERT INTO dbENC9102 (NUM_DOC) VALUES (3); INSERT INTO dbENC9102 (NUM_DOC) VALUES (4)", cs)
-        Using watcher As New DialogWatcher
+        Using watcher As New DialogWatcher, parent As New MINETRA.WinForms.MinetraMainMenuRibbonMDIForm
+            parent.Show()
             watcher.Handlers("xEBN180021") = Sub(f)
                                                  Dim note As MINETRA.WinForms.eBook.Forms.xEBN180021 = CType(f, MINETRA.WinForms.eBook.Forms.xEBN180021)
                                                  Assert.Equal(3, note.Num_Doc)
                                                  note.NoteTextBox.Text = "Pagar el viernes"
                                                  note.AceptarButton.PerformClick()
                                              End Sub
-            Dim options As New MenuOptions("SEMANOTAFACTURA")
+            Dim options As New MenuOptions("SEMANOTAFACTURA") With {.ParentForm = parent}
             options.ParameterList.AddRange({"A", "3"})
             options.PerformOption()
             Assert.Equal({"xEBN180021"}, watcher.Dialogs)
@@ -109,15 +112,14 @@ Public Class ProgramTests
     <Fact>
     Public Sub MenuOptions_ActionsRunWithTheirMessages()
         SqlHelper.ExecuteNonQuery("CREATE TABLE sp_t (v int); CREATE PROCEDURE usp_p AS INSERT INTO sp_t (v) VALUES (2)", cs)
+        SqlHelper.ExecuteNonQuery("CREATE PROCEDURE usp_q @params int AS INSERT INTO sp_t (v) VALUES (@params)", cs)
         SqlHelper.ExecuteNonQuery("INSERT INTO dbPROCEDURES (NAME) VALUES ('usp_p'); INSERT INTO dbACCOUNTINGSYSTEM (CLAVE, NOMBRE) VALUES ('CONT', 'Contable')", cs)
-        Assert.Empty(run("SPEXEC", "N'INSERT INTO sp_t (v) VALUES (1)'"))
+        Assert.Empty(run("SPEXEC", "usp_q", "1"))
         Assert.Equal({"Proceso terminado correctamente."}, run("PROCEDIMIENTOS", "1"))
         Assert.Equal(3, CInt(SqlHelper.ExecuteScalar("SELECT SUM(v) FROM sp_t", cs)))
         Assert.Equal({"No existe book de Series [eFact_Folios]."}, run("SEMANOTAFACTURA", "A", "3"))
         Assert.Equal({"PerformAccountingSystem_RelacCuentaDepto: Sistema Contable  no existe."}, run("XEBD240010"))
         Assert.Equal({"PerformAccountingSystem_RelacCuentaDepto: Sistema Contable CONT no tiene book de relación Cuenta-Depto."}, run("XEBD240010", "CONT"))
-        Assert.Empty(run("APM", "1"))
-        Assert.Empty(run("CM", "1"))
         Assert.Equal({"Esta opcion solo puede ejecutarse dentro de una lista de tareas"}, run("EB"))
         Assert.Equal({"No fue posible ejecutar TecMilCreateWs"}, run("EC"))
         Assert.Equal({"No fue posible ejecutar DineroElectronico"}, run("EG"))
