@@ -241,8 +241,9 @@ Partial Public Class xEBM100012
             If String.IsNullOrEmpty(ClientConfig.GetConfig.ClientName) Then
                 ' ShowDialog blocks, so the rest of the load waits until the user closes the setup
                 ' form.
-                Dim xForm As New xESC320010()
-                xForm.ShowDialog()
+                Using xForm As New xESC320010()
+                    xForm.ShowDialog()
+                End Using
             End If
 
         Catch ex As Exception

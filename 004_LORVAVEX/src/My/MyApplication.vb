@@ -66,7 +66,7 @@ Namespace My
                     Configuracion.connectionString = CONFIG.SystemConnectionString
 
                     'Validar y autenticar usuario
-                    If ((gUsuario Is Nothing OrElse gUsuario.Login.Trim() = "") AndAlso e.CommandLine.Count > 0) Then
+                    If ((gUsuario Is Nothing OrElse gUsuario.Login.Trim() = "") AndAlso e.CommandLine.Count > 1) Then
 
                         If (CLS_USUARIO.ExistUsuario_(e.CommandLine(0), e.CommandLine(1))) Then
 
@@ -112,6 +112,7 @@ Namespace My
 
             Catch ex As Exception
                 MessageBox.Show(String.Format("{0} ::: {1}", ex.TargetSite.Name, ex.Message))
+                End
             End Try
 
         End Sub

@@ -145,7 +145,7 @@ Module MOD_FUNCIONES
             TablaDatos = Datos.DataSource
             indice = 0
 
-            If Not (Datos.TableStyles(0) Is Nothing) Then
+            If Datos.TableStyles.Count > 0 Then
                 estilo = Datos.TableStyles(0)
                 For Each estColum In estilo.GridColumnStyles()
                     encabezados(indice) = estColum.HeaderText
@@ -266,7 +266,7 @@ Module MOD_FUNCIONES
             Hoja = 1
             Dim Celda As Integer = 0
             Dim indice As Integer = 0
-            If Not (Datos.TableStyles(0) Is Nothing) Then
+            If Datos.TableStyles.Count > 0 Then
                 estilo = Datos.TableStyles(0)
                 For Each estColum In estilo.GridColumnStyles()
                     encabezados(indice) = estColum.HeaderText
@@ -313,6 +313,7 @@ Module MOD_FUNCIONES
                     .Workbooks(1).SaveAs(Funciones.mod_path_(Path) & NombreArchivo & ".xls")
                 End If
                 .Workbooks(1).Close()
+                .Quit()
             End With
         Catch exc As Exception
             MessageBox.Show("ExportaDataGridToExcel : " & exc.Message)
@@ -346,7 +347,7 @@ Module MOD_FUNCIONES
         Catch exc As Exception
             MessageBox.Show("ExportaDataGridToExcel : " & exc.Message)
         Finally
-            If ExcelAbierto Then
+            If ObjExcel IsNot Nothing Then
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(ObjExcel)
             End If
         End Try
