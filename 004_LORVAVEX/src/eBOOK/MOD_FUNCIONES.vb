@@ -326,7 +326,6 @@ Module MOD_FUNCIONES
 
     Public Sub AbreesteArchivodeExcel(ByVal NombreArchivo As String)
         Dim ObjExcel As Object = Nothing
-        Dim ExcelAbierto As Boolean
 
         Try
             If IO.File.Exists(NombreArchivo.Trim) Then
@@ -339,10 +338,8 @@ Module MOD_FUNCIONES
 
                 ObjExcel.Workbooks.Open(NombreArchivo.Trim) 'abre excel ya con el libro
                 ObjExcel.Visible = True
-                ExcelAbierto = True
             Else
                 MessageBox.Show("No encuentro el archivo " & NombreArchivo & ". Revise que el archivo exista y que tiene acceso.", "Precaución", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                ExcelAbierto = False
             End If
         Catch exc As Exception
             MessageBox.Show("ExportaDataGridToExcel : " & exc.Message)
