@@ -4,7 +4,7 @@
 # (e.g. `./start.sh demo demo` or `./start.sh demo demo BACKUP 1`).
 set -euo pipefail
 root=$(cd "$(dirname "$0")" && pwd)
-bin="$root/004_LORVAVEX/src/bin/Debug/net48"
+bin="$root/LORVAVEX/src/bin/Debug/net48"
 [ -f "$bin/LORVAVEX.exe" ] || dotnet build "$root/LORVAVEX.sln" -nologo -v q
 export MONO_IOMAP=all
 if ! (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null; then
