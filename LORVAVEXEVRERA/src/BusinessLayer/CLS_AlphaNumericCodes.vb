@@ -5,9 +5,8 @@ Namespace BusinessLayer
 Public Class CLS_AlphaNumericCodes
 
     Public Shared Function GetNextCode36(ByVal ActualCode As String) As String
-        Dim code = ActualCode
-        Dim claveActual = code
-        Dim claveNueva As [String] = ""
+        Dim claveActual = ActualCode
+        Dim claveNueva As String = ""
 
         'validar
         validar(claveActual)
