@@ -259,12 +259,9 @@ Public Class CLS_ActiveDirectory
         ' dominios en forest 
         Dim availabilityList As New List(Of CLS_ADDomainAvailability_Info)
 
-        Dim task As CLS_ADDomainAvailability_Info
-
         ' Domains are checked one after another, and each check may wait for a network timeout.
         For Each item As String In listDomains
-            task = CheckDomainAvailability(item)
-            availabilityList.Add(task)
+            availabilityList.Add(CheckDomainAvailability(item))
         Next
 
         Return availabilityList
