@@ -277,7 +277,7 @@ Public Class CLS_ActiveDirectory
 
         For Each item As String In domains
             ' Create a new task running the lambda expression on a thread from the task pool. 
-            listTasks.Add(Task.Run(Function() AddUsersInList(item)))
+            listTasks.Add(Task.Run(Function() GetDomainUsers(item)))
         Next
 
         ' Esperar hasta que se completen las tareas 
@@ -298,7 +298,7 @@ Public Class CLS_ActiveDirectory
         Return infoResponse
     End Function
 
-    Private Shared Function AddUsersInList(domainName As String) As List(Of CLS_ADUser_Info)
+    Private Shared Function GetDomainUsers(domainName As String) As List(Of CLS_ADUser_Info)
         ' Binds with the current Windows identity; no credentials are passed.
         Using domCtx As New PrincipalContext(ContextType.Domain, domainName)
             Return GetAllUsersInfo(domCtx)
