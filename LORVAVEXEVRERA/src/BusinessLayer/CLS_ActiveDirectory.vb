@@ -81,18 +81,18 @@ Public Class CLS_ActiveDirectory
     ''' <param name="UserToSearch">Nombre del usuario a buscar</param>
     ''' <returns>Información del usuario del AD</returns>
     Public Shared Function GetUserInfo(ServerName As String, UserName As String, Password As String, UserToSearch As String) As CLS_ADUser_Info
-        Using ah As New PrincipalContext(ContextType.Domain, ServerName, UserName, Password)
+        Using domainContext As New PrincipalContext(ContextType.Domain, ServerName, UserName, Password)
             ' FindByIdentity returns Nothing when the account is not found, and GetUserInfo(user)
             ' then returns Nothing.
-            Using up As UserPrincipal = UserPrincipal.FindByIdentity(ah, IdentityType.SamAccountName, UserToSearch)
+            Using up As UserPrincipal = UserPrincipal.FindByIdentity(domainContext, IdentityType.SamAccountName, UserToSearch)
                 Return GetUserInfo(up)
             End Using
         End Using
     End Function
 
     Public Shared Function GetUserInfo(ServerName As String, UserName As String, Password As String, GuidToSearch As Guid) As CLS_ADUser_Info
-        Using ah As New PrincipalContext(ContextType.Domain, ServerName, UserName, Password)
-            Using up As UserPrincipal = UserPrincipal.FindByIdentity(ah, IdentityType.Guid, GuidToSearch.ToString)
+        Using domainContext As New PrincipalContext(ContextType.Domain, ServerName, UserName, Password)
+            Using up As UserPrincipal = UserPrincipal.FindByIdentity(domainContext, IdentityType.Guid, GuidToSearch.ToString)
                 Return GetUserInfo(up)
             End Using
         End Using
@@ -103,16 +103,16 @@ Public Class CLS_ActiveDirectory
     ''' <param name="UserToSearch">Nombre del usuario a buscar</param>
     ''' <returns>Información del usuario del AD</returns>
     Public Shared Function GetUserInfo(UserToSearch As String) As CLS_ADUser_Info
-        Using ah As New PrincipalContext(ContextType.Domain)
-            Using up As UserPrincipal = UserPrincipal.FindByIdentity(ah, IdentityType.SamAccountName, UserToSearch)
+        Using domainContext As New PrincipalContext(ContextType.Domain)
+            Using up As UserPrincipal = UserPrincipal.FindByIdentity(domainContext, IdentityType.SamAccountName, UserToSearch)
                 Return GetUserInfo(up)
             End Using
         End Using
     End Function
 
     Public Shared Function GetUserInfo(GuidToSearch As Guid) As CLS_ADUser_Info
-        Using ah As New PrincipalContext(ContextType.Domain)
-            Using up As UserPrincipal = UserPrincipal.FindByIdentity(ah, IdentityType.Guid, GuidToSearch.ToString)
+        Using domainContext As New PrincipalContext(ContextType.Domain)
+            Using up As UserPrincipal = UserPrincipal.FindByIdentity(domainContext, IdentityType.Guid, GuidToSearch.ToString)
                 Return GetUserInfo(up)
             End Using
         End Using
