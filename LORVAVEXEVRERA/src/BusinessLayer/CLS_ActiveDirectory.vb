@@ -81,18 +81,18 @@ Public Class CLS_ActiveDirectory
     ''' <param name="UserToSearch">Nombre del usuario a buscar</param>
     ''' <returns>Información del usuario del AD</returns>
     Public Shared Function GetUserInfo(ServerName As String, UserName As String, Password As String, UserToSearch As String) As CLS_ADUser_Info
-        Using ah As New PrincipalContext(ContextType.Domain, ServerName, UserName, Password)
+        Using domainContext As New PrincipalContext(ContextType.Domain, ServerName, UserName, Password)
             ' FindByIdentity returns Nothing when the account is not found, and GetUserInfo(user)
             ' then returns Nothing.
-            Using up As UserPrincipal = UserPrincipal.FindByIdentity(ah, IdentityType.SamAccountName, UserToSearch)
+            Using up As UserPrincipal = UserPrincipal.FindByIdentity(domainContext, IdentityType.SamAccountName, UserToSearch)
                 Return GetUserInfo(up)
             End Using
         End Using
     End Function
 
     Public Shared Function GetUserInfo(ServerName As String, UserName As String, Password As String, GuidToSearch As Guid) As CLS_ADUser_Info
-        Using ah As New PrincipalContext(ContextType.Domain, ServerName, UserName, Password)
-            Using up As UserPrincipal = UserPrincipal.FindByIdentity(ah, IdentityType.Guid, GuidToSearch.ToString)
+        Using domainContext As New PrincipalContext(ContextType.Domain, ServerName, UserName, Password)
+            Using up As UserPrincipal = UserPrincipal.FindByIdentity(domainContext, IdentityType.Guid, GuidToSearch.ToString)
                 Return GetUserInfo(up)
             End Using
         End Using
@@ -103,16 +103,16 @@ Public Class CLS_ActiveDirectory
     ''' <param name="UserToSearch">Nombre del usuario a buscar</param>
     ''' <returns>Información del usuario del AD</returns>
     Public Shared Function GetUserInfo(UserToSearch As String) As CLS_ADUser_Info
-        Using ah As New PrincipalContext(ContextType.Domain)
-            Using up As UserPrincipal = UserPrincipal.FindByIdentity(ah, IdentityType.SamAccountName, UserToSearch)
+        Using domainContext As New PrincipalContext(ContextType.Domain)
+            Using up As UserPrincipal = UserPrincipal.FindByIdentity(domainContext, IdentityType.SamAccountName, UserToSearch)
                 Return GetUserInfo(up)
             End Using
         End Using
     End Function
 
     Public Shared Function GetUserInfo(GuidToSearch As Guid) As CLS_ADUser_Info
-        Using ah As New PrincipalContext(ContextType.Domain)
-            Using up As UserPrincipal = UserPrincipal.FindByIdentity(ah, IdentityType.Guid, GuidToSearch.ToString)
+        Using domainContext As New PrincipalContext(ContextType.Domain)
+            Using up As UserPrincipal = UserPrincipal.FindByIdentity(domainContext, IdentityType.Guid, GuidToSearch.ToString)
                 Return GetUserInfo(up)
             End Using
         End Using
@@ -259,12 +259,9 @@ Public Class CLS_ActiveDirectory
         ' dominios en forest 
         Dim availabilityList As New List(Of CLS_ADDomainAvailability_Info)
 
-        Dim task As CLS_ADDomainAvailability_Info
-
         ' Domains are checked one after another, and each check may wait for a network timeout.
         For Each item As String In listDomains
-            task = CheckDomainAvailability(item)
-            availabilityList.Add(task)
+            availabilityList.Add(CheckDomainAvailability(item))
         Next
 
         Return availabilityList
@@ -280,7 +277,7 @@ Public Class CLS_ActiveDirectory
 
         For Each item As String In domains
             ' Create a new task running the lambda expression on a thread from the task pool. 
-            listTasks.Add(Task.Run(Function() AddUsersInList(item)))
+            listTasks.Add(Task.Run(Function() GetDomainUsers(item)))
         Next
 
         ' Esperar hasta que se completen las tareas 
@@ -301,7 +298,7 @@ Public Class CLS_ActiveDirectory
         Return infoResponse
     End Function
 
-    Private Shared Function AddUsersInList(domainName As String) As List(Of CLS_ADUser_Info)
+    Private Shared Function GetDomainUsers(domainName As String) As List(Of CLS_ADUser_Info)
         ' Binds with the current Windows identity; no credentials are passed.
         Using domCtx As New PrincipalContext(ContextType.Domain, domainName)
             Return GetAllUsersInfo(domCtx)
