@@ -133,8 +133,8 @@ Public Class CLS_EXCEL_IMPORT_CNF
                        "CVE_BLOQ=" & bookCode & " and ID_DOC=" & templatecode & _
                        " and DES_BLOQ='" & Replace(bookname, "'", "''") & "'  " & _
                        "ORDER BY id;"
-            CType(da, CLS_SQL_DATA).SetDataAdapter_(sql)
-            CType(da, CLS_SQL_DATA).DataAdapter.Fill(ds, "List")
+            da.SetDataAdapter_(sql)
+            da.DataAdapter.Fill(ds, "List")
             iCount = ds.Tables("List").Rows.Count
             If iCount > 0 Then
                 ' Sheet name, book name, last import date and last file come from the first row

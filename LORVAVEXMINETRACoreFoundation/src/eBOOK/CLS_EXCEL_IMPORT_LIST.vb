@@ -28,8 +28,8 @@ Public Class CLS_EXCEL_IMPORT_LIST
             Dim sql As String = "SELECT DISTINCT CVE_BLOQ, ID_DOC, DES_BLOQ " & _
                     "FROM dbExcelImportConf " & _
                     "ORDER BY DES_BLOQ;"
-            CType(da, CLS_SQL_DATA).SetDataAdapter_(sql)
-            CType(da, CLS_SQL_DATA).DataAdapter.Fill(ds, "List")
+            da.SetDataAdapter_(sql)
+            da.DataAdapter.Fill(ds, "List")
             Dim lista() As CLS_EXCEL_IMPORT_CNF
             Dim j As CLS_EXCEL_IMPORT_CNF
             Dim iCount As Integer = ds.Tables("List").Rows.Count
