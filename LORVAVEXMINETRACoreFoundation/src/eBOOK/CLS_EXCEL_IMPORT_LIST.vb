@@ -31,7 +31,6 @@ Public Class CLS_EXCEL_IMPORT_LIST
             da.SetDataAdapter_(sql)
             da.DataAdapter.Fill(ds, "List")
             Dim lista() As CLS_EXCEL_IMPORT_CNF
-            Dim j As CLS_EXCEL_IMPORT_CNF
             Dim iCount As Integer = ds.Tables("List").Rows.Count
             If iCount > 0 Then
                 'preparando el arreglo
@@ -43,8 +42,7 @@ Public Class CLS_EXCEL_IMPORT_LIST
                     bCode = CInt(ds.Tables("List").Rows(i - 1).Item("CVE_BLOQ").ToString)
                     tCode = CInt(ds.Tables("List").Rows(i - 1).Item("ID_DOC").ToString)
                     bName = ds.Tables("List").Rows(i - 1).Item("DES_BLOQ").ToString
-                    j = New CLS_EXCEL_IMPORT_CNF(bCode, tCode, bName)
-                    lista(i - 1) = j
+                    lista(i - 1) = New CLS_EXCEL_IMPORT_CNF(bCode, tCode, bName)
                 Next
                 list_ = lista
             Else
