@@ -12,19 +12,18 @@ Namespace MinetraUpdaterCore.Classes
         ''' </summary>
         Public Shared Function GetModules(ByVal installationFolderPath As String) As List(Of [Module])
             Dim modules As New List(Of [Module])
-            Dim folder As Object = New DirectoryInfo(installationFolderPath)
+            Dim folder As New DirectoryInfo(installationFolderPath)
             Dim files() As FileInfo = folder.GetFiles("*.exe")
-            Dim mod_CHK As Object = New Business.VerifyModules.CheckUpdateProductsFile()
+            Dim mod_CHK As New Business.VerifyModules.CheckUpdateProductsFile()
             For Each item As Entities.Response.Product In mod_CHK.GetProducts
-                Dim exeFiles As FileInfo() = files
-                For Each infoFile As FileInfo In exeFiles
+                For Each infoFile As FileInfo In files
                     ' Exact, case-sensitive file name match, so "App.EXE" does not match product
                     ' "App".
                     If infoFile.Name.Equals(String.Format("{0}.exe", item.Name)) Then
                         ' Name and Version come from the executable's own version resource, not
                         ' from the product entry.
-                        Dim versionInfo As Object = FileVersionInfo.GetVersionInfo(infoFile.FullName)
-                        Dim module1 As Object = New [Module] With {
+                        Dim versionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(infoFile.FullName)
+                        Dim module1 As New [Module] With {
                             .Name = versionInfo.FileDescription,
                             .FilesPath = installationFolderPath,
                             .Version = versionInfo.FileVersion,
@@ -42,21 +41,20 @@ Namespace MinetraUpdaterCore.Classes
         ''' GetModules, Files stays as the empty list the constructor creates.
         ''' </summary>
         Public Shared Function GetModule(ByVal installationPath As String, ByVal moduleName As String) As [Module]
-            Dim dirModule As Object = New DirectoryInfo(installationPath)
+            Dim dirModule As New DirectoryInfo(installationPath)
             Dim filesExecModule() As FileInfo = dirModule.GetFiles("*.exe")
             Dim mod_CHK As New Business.VerifyModules.CheckUpdateProductsFile()
-            Dim item As Object = mod_CHK.GetProducts.Find(Function(x) x.Name.Equals(moduleName, StringComparison.OrdinalIgnoreCase))
+            Dim item As Entities.Response.Product = mod_CHK.GetProducts.Find(Function(x) x.Name.Equals(moduleName, StringComparison.OrdinalIgnoreCase))
             If item Is Nothing Then Return Nothing
             ' Builds the path from item.Name, so the casing stored in the product list is used,
             ' not moduleName's.
-            Dim moduleInDiskInfo As Object = FileVersionInfo.GetVersionInfo(New FileInfo(Path.Combine(installationPath, String.Format("{0}.exe", item.Name))).FullName)
-            Dim _ModuleFinal = New Entities.Module With {
+            Dim moduleInDiskInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(New FileInfo(Path.Combine(installationPath, String.Format("{0}.exe", item.Name))).FullName)
+            Return New Entities.Module With {
                     .Name = moduleInDiskInfo.FileDescription,
                     .FilesPath = installationPath,
                     .Version = moduleInDiskInfo.FileVersion,
                     .Executables = item.Executables
                 }
-            Return _ModuleFinal
         End Function
     End Class
 End Namespace
