@@ -36,7 +36,7 @@ Namespace MinetraUpdaterCore.Classes.Logs
             ' Folders are named day-month-year, so an alphabetic listing groups by day of month
             ' rather than by date.
             Dim dateDirectory As String = $"{DateTime.Now:dd-MM-yyyy}"
-            Dim todayDirectory As String = Path.Combine(GlobalProperties.LogsPathRoot, $"{dateDirectory}")
+            Dim todayDirectory As String = Path.Combine(GlobalProperties.LogsPathRoot, dateDirectory)
             If Not Directory.Exists(todayDirectory) Then Directory.CreateDirectory(todayDirectory)
             ' ".txt" is added only when the name lacks it anywhere, so "Errors" becomes
             ' "Errors.txt" while "a.txt.bak" is kept as is.
