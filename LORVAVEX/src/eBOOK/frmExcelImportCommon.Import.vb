@@ -25,7 +25,7 @@ Partial Public Class frmExcelImportCommon
     ''' counters, registers the book, optionally attaches the file and saves the settings.
     ''' </summary>
     Private Sub generateBook()
-        Dim b As New CLS_PLANTILLA()
+        Dim plantilla As New CLS_PLANTILLA()
         Dim bloque As New CLS_BLOQUE()
         Dim cve_doc, cve_bloq As Integer
         Dim sql_enc, sql_det, sql_aux As String
@@ -45,10 +45,10 @@ Partial Public Class frmExcelImportCommon
         Dim batchLow, batchHig As Integer
         Dim FalloError As Integer = 0
         Dim FalloMostrado As Integer = 0
-        Dim preguntado As String = ""
+        Dim seleccionados As String = ""
         Dim arr() As String
 
-        Dim dummyDate As DateTime
+        Dim fecha As DateTime
 
         Try
             If txtBookName.Text.Trim.Length = 0 Then
@@ -63,10 +63,10 @@ Partial Public Class frmExcelImportCommon
             ' 1.
             For i = 1 To DataCount
                 If DataGrid1.IsSelected(i - 1) Then
-                    preguntado = preguntado & i - 1 & ","
+                    seleccionados = seleccionados & i - 1 & ","
                 End If
             Next
-            arr = preguntado.Split(",")
+            arr = seleccionados.Split(",")
 
             For i = 1 To arr.Length - 1
                 DataGrid1.Select(arr(i - 1))
@@ -74,8 +74,8 @@ Partial Public Class frmExcelImportCommon
             Cursor = Cursors.WaitCursor
 
             If Not (useConfObject) Then
-                b.DESC_DOC = txtTemplate.Text.Trim
-                cve_doc = b.insert()
+                plantilla.DESC_DOC = txtTemplate.Text.Trim
+                cve_doc = plantilla.insert()
                 If cve_doc <= 0 Then
                     MessageBox.Show("Ocurrio un error al tratar de importar el archivo (Insercion de Plantilla)", "Aviso")
                     Exit Sub
@@ -200,16 +200,16 @@ Partial Public Class frmExcelImportCommon
                                         If Not IsNumeric(mes) Then dateError = True
                                         If Not IsNumeric(dia) Then dateError = True
                                         Try
-                                            dummyDate = New DateTime(ano, mes, dia)
+                                            fecha = New DateTime(ano, mes, dia)
                                         Catch ex As Exception
                                             dateError = True
                                         End Try
-                                        If IsNothing(dummyDate) Then dateError = True
+                                        If IsNothing(fecha) Then dateError = True
                                     End If
                                 End If
 
                                 If Not dateError Then
-                                    sql_det = sql_det & ",'" & Format(dummyDate, "MM/dd/yyyy") & "'"
+                                    sql_det = sql_det & ",'" & Format(fecha, "MM/dd/yyyy") & "'"
                                 Else
                                     sql_det = sql_det & ",null"
                                 End If
@@ -313,22 +313,22 @@ Partial Public Class frmExcelImportCommon
                 ' The whole file is read into memory and saved as an attachment linked to the book
                 ' through dbCONF_BLOQ and cve_bloq.
                 Dim fileInfo As New FileInfo(txtFileName.Text)
-                Dim aliasAttach As New CLS_FileAttachInfo()
-                aliasAttach.ProgramSec = "dbCONF_BLOQ"
-                aliasAttach.IdSec = cve_bloq
+                Dim attachInfo As New CLS_FileAttachInfo()
+                attachInfo.ProgramSec = "dbCONF_BLOQ"
+                attachInfo.IdSec = cve_bloq
                 Dim fs As New FileStream(fileInfo.FullName, FileMode.Open, FileAccess.Read)
-                aliasAttach.FileName = txtFileName.Text
-                aliasAttach.ContentType = fileInfo.Extension
-                aliasAttach.IdSec = cve_bloq
-                aliasAttach.ProgramSec = "dbCONF_BLOQ"
-                aliasAttach.AttachDate = Now
+                attachInfo.FileName = txtFileName.Text
+                attachInfo.ContentType = fileInfo.Extension
+                attachInfo.IdSec = cve_bloq
+                attachInfo.ProgramSec = "dbCONF_BLOQ"
+                attachInfo.AttachDate = Now
                 Dim fileBytes(fileInfo.Length - 1) As Byte
                 fs.Read(fileBytes, 0, fs.Length)
                 fs.Close()
-                aliasAttach.FileData = fileBytes
-                Dim AttachBuSnP As New CLS_FileAttach()
-                AttachBuSnP.ConnectionString = Configuracion.connectionString
-                AttachBuSnP.Save(aliasAttach)
+                attachInfo.FileData = fileBytes
+                Dim fileAttach As New CLS_FileAttach()
+                fileAttach.ConnectionString = Configuracion.connectionString
+                fileAttach.Save(attachInfo)
             End If
 
             ' For a new template, errors let the user keep the book or roll everything back. When
