@@ -80,7 +80,7 @@ Partial Public Class frmExcelImportCommon
     ''' </summary>
     Private Function CreateBookStructure(ByRef book As CLS_BLOQUE, ByVal templateCode As Integer, ByRef totalIncludedColumns As Integer, ByRef totalColumns As Integer, ByRef includedColumns() As Integer, ByRef insertFields As String, ByRef includedTypes() As String) As Integer
 
-        Dim j, i, t, SS As Integer
+        Dim j, i, bookCode, SS As Integer
         Dim sqlQuery As String
         Dim si As Integer
 
@@ -113,11 +113,11 @@ Partial Public Class frmExcelImportCommon
             book.partialName3 = getNormalizedString(txtField3.Text.Trim)
             book.partialName4 = getNormalizedString(txtField4.Text.Trim)
             book.partialName5 = getNormalizedString(txtField5.Text.Trim)
-            t = book.insert
+            bookCode = book.insert
             ' A failed insert returns before any control or table is created.
-            If (t <= 0) Then
+            If (bookCode <= 0) Then
                 MessageBox.Show("Ocurrio un error al tratar de importar el archivo (Insercion de Book)", "Aviso")
-                Return t
+                Return bookCode
             End If
 
             ' Creacion de controles de captura
@@ -168,7 +168,7 @@ Partial Public Class frmExcelImportCommon
             Next
 
             ' Creacion de tablas
-            Operacion = "CREATE TABLE dbENC" & t & " (" & book.sqlCamposENC
+            Operacion = "CREATE TABLE dbENC" & bookCode & " (" & book.sqlCamposENC
             For SS = 1 To DataGrid2.DataSource.count
                 If DataGrid2.Item(SS - 1, 1).ToString.Trim = "Incluir" Then
                     'En Columns se guardan los numeros de columnas que fueron requeridas
@@ -206,11 +206,11 @@ Partial Public Class frmExcelImportCommon
 
             ' Both CREATE TABLE statements go to the server in one batch. The book record and its
             ' controls are already inserted at this point, and a failure here returns -1.
-            Operacion &= "CREATE TABLE dbDET" & t & " (" & book.sqlCamposDET & ");"
+            Operacion &= "CREATE TABLE dbDET" & bookCode & " (" & book.sqlCamposDET & ");"
             sqlQuery = Operacion
 
             SqlHelper.ExecuteNonQuery(sqlQuery, CONFIG.SystemConnectionString)
-            Return t
+            Return bookCode
 
 
         Catch ex As Exception
@@ -231,7 +231,7 @@ Partial Public Class frmExcelImportCommon
         txtBook.Focus()
     End Sub
 
-    Private Sub rdoUpdateBookX_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdoNewBook.CheckedChanged
+    Private Sub rdoNewBook_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdoNewBook.CheckedChanged
         setInputFields()
     End Sub
 
