@@ -81,7 +81,6 @@ Partial Public Class frmExcelImportCommon
     Private Function CreateBookStructure(ByRef book As CLS_BLOQUE, ByVal templateCode As Integer, ByRef totalIncludedColumns As Integer, ByRef totalColumns As Integer, ByRef includedColumns() As Integer, ByRef insertFields As String, ByRef includedTypes() As String) As Integer
 
         Dim j, i, bookCode, SS As Integer
-        Dim sqlQuery As String
         Dim si As Integer
 
         ' Dimiensiones del control
@@ -207,9 +206,8 @@ Partial Public Class frmExcelImportCommon
             ' Both CREATE TABLE statements go to the server in one batch. The book record and its
             ' controls are already inserted at this point, and a failure here returns -1.
             Operacion &= "CREATE TABLE dbDET" & bookCode & " (" & book.sqlCamposDET & ");"
-            sqlQuery = Operacion
 
-            SqlHelper.ExecuteNonQuery(sqlQuery, CONFIG.SystemConnectionString)
+            SqlHelper.ExecuteNonQuery(Operacion, CONFIG.SystemConnectionString)
             Return bookCode
 
 
@@ -390,8 +388,7 @@ Partial Public Class frmExcelImportCommon
             dt = CLS_CONFIGIMPORTEXCEL.getConfigTable2(TemplateId)
             Try
                 Cursor = Cursors.WaitCursor
-                Dim countOfRows As Integer = dt.Rows.Count
-                For rows As Integer = 1 To countOfRows
+                For rows As Integer = 1 To dt.Rows.Count
                     If dt.Rows(rows - 1).Item("ListOrder") = 1 Then
                         lblField1.Text = dt.Rows(rows - 1).Item("Prompt")
                         txtField1.Tag = dt.Rows(rows - 1).Item("HelpId")

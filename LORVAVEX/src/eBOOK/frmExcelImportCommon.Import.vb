@@ -103,8 +103,7 @@ Partial Public Class frmExcelImportCommon
                 ' for columns marked "I", so the types must line up, in order, with ColumnCode.
                 ReDim tipoColumn(0 To cveColumn.Length - 1)
                 j = 0
-                Dim c = ConfObject.ColumnType.Length - 1
-                For i = 0 To c
+                For i = 0 To ConfObject.ColumnType.Length - 1
                     If ConfObject.IncludeColumn(i) = "I" Then
                         If ConfObject.ColumnType(i) = "T" Then tipoColumn(j) = "Texto"
                         If ConfObject.ColumnType(i) = "C" Then tipoColumn(j) = "Clave"
@@ -118,8 +117,7 @@ Partial Public Class frmExcelImportCommon
                 ' sql_det for each row.
                 enc_marcador = ""
                 Dim s As String
-                Dim rows = DataGrid2.DataSource.count
-                For i = 1 To rows
+                For i = 1 To DataGrid2.DataSource.count
                     If DataGrid2(i - 1, 1).ToString.Trim = "Incluir" Then
                         s = DataGrid2(i - 1, 2).ToString.Trim
                         enc_marcador &= "," & quoteColumnName(s)
@@ -456,9 +454,8 @@ Partial Public Class frmExcelImportCommon
             ConfObject.WorkSheetName = lstSheet.Items(lstSheet.SelectedIndex).ToString
             ConfObject.ColumnCode = includedColumns
 
-            Dim cnt = DataGrid2.DataSource.Count
             Dim s As String
-            For campo = 1 To cnt
+            For campo = 1 To DataGrid2.DataSource.Count
                 If DataGrid2(campo - 1, 1).ToString = "Incluir" Then
                     vInclude(campo - 1) = "I"
                 Else

@@ -338,11 +338,9 @@ Partial Public Class frmExcelImportCommon
             Next
 
             If Me.useConfObject Then
-                Dim k As Integer
                 ' Saved settings are applied by position. Entries past the sheet's column count
                 ' are skipped, and an unknown type code leaves the default "Texto".
-                k = ConfObject.IncludeColumn.Length
-                For i = 1 To k
+                For i = 1 To ConfObject.IncludeColumn.Length
 
                     If i <= tm.Columns.Count Then
                         r = dt1.Rows(i - 1)
