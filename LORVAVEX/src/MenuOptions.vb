@@ -296,11 +296,8 @@ Public Class MenuOptions
         PerformForm(frmSemaforo)
     End Sub
 
-    Private Sub Perform_SemaforoIntegradorCliente(ByVal Num_Doc As Integer)
+    Private Sub Perform_SemaforoIntegradorCliente(ByVal IdCliente As Integer)
         Try
-            Dim IdCliente As Integer
-            IdCliente = Num_Doc
-
             Dim ctlFilter As MINETRA.WinForms.CompanySearchXtraUserControl = Nothing
 
             Dim ClientConfigForm As New xEBC850010

@@ -34,8 +34,6 @@ Namespace My
                         .CONN_STRING_PASS = .PassConnectionString
                         .CONN_STRING_BOOK = .SystemConnectionString
                         .CLAVE_SISTEMA = My.Resources.AssemblyName
-
-                        Dim bdf As String = CONFIG.SystemConnectionString
                     End With
                 End If
 
