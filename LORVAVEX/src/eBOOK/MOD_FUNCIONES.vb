@@ -128,7 +128,7 @@ Module MOD_FUNCIONES
         Dim Row As DataRow = Nothing
         Dim TablaDatos As DataTable
         Dim Celda As Integer
-        Dim Hoja As Integer
+        Dim Renglon As Integer
         Dim oExcel As Object = Nothing
         Dim estilo As DataGridTableStyle
         Dim estColum As DataGridColumnStyle
@@ -140,7 +140,7 @@ Module MOD_FUNCIONES
                 MessageBox.Show("No hay datos para ser exportados", "Presione el botón para continuar", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            Hoja = 1
+            Renglon = 1
             Celda = 0
             TablaDatos = Datos.DataSource
             indice = 0
@@ -168,18 +168,18 @@ Module MOD_FUNCIONES
                 MessageBox.Show("Presione el boton para continuar y espere unos minutos por favor", "Cargando información a Excel", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
                 For Celda = 0 To indice - 1
-                    .Cells(Hoja, Celda + 1).Value = encabezados(Celda)
+                    .Cells(Renglon, Celda + 1).Value = encabezados(Celda)
                 Next
-                Hoja += 1
+                Renglon += 1
                 For Each Row In TablaDatos.Rows
                     Celda = 1
                     For Celda = 0 To indice - 1
                         Try
-                            .Cells(Hoja, Celda + 1).Value = Row(mapeo(Celda))
+                            .Cells(Renglon, Celda + 1).Value = Row(mapeo(Celda))
                         Catch ex As Exception
                         End Try
                     Next
-                    Hoja += 1
+                    Renglon += 1
                 Next
                 oExcel.Visible = True
             End With
@@ -195,7 +195,7 @@ Module MOD_FUNCIONES
 
     Public Sub ExportaDataGridToExcel(ByVal Tabla As DataTable, ByVal Campos() As String)
         Dim Row As DataRow = Nothing
-        Dim Hoja As Integer
+        Dim Renglon As Integer
         Dim oExcel As Object
         Dim columna As Integer
         Dim indice As Integer
@@ -205,7 +205,7 @@ Module MOD_FUNCIONES
                 MessageBox.Show("No hay datos para ser exportados", "Presione el botón para continuar", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            Hoja = 1
+            Renglon = 1
             columna = 0
             indice = 0
             If Not Campos Is Nothing AndAlso Campos.Length > 0 Then
@@ -231,18 +231,18 @@ Module MOD_FUNCIONES
 
                 oExcel.Visible = True
                 For columna = 0 To indice - 1
-                    .Cells(Hoja, columna + 1).Value = Campos(columna)
+                    .Cells(Renglon, columna + 1).Value = Campos(columna)
                 Next
-                Hoja += 1
+                Renglon += 1
                 For Each Row In Tabla.Rows
                     columna = 1
                     For columna = 0 To indice - 1
                         Try
-                            .Cells(Hoja, columna + 1).Value = Row(Campos(columna))
+                            .Cells(Renglon, columna + 1).Value = Row(Campos(columna))
                         Catch ex As Exception
                         End Try
                     Next
-                    Hoja += 1
+                    Renglon += 1
                 Next
             End With
 
@@ -254,7 +254,7 @@ Module MOD_FUNCIONES
 
     Public Sub ExportaGridaesteArchivodeExcel(ByVal Datos As DataGrid, ByVal Path As String, ByVal NombreArchivo As String)
         Dim Row As DataRow = Nothing
-        Dim Hoja As Integer
+        Dim Renglon As Integer
         Dim oExcel As Object = Nothing
         Dim ExcelOpen As Boolean
         Dim estilo As DataGridTableStyle
@@ -263,7 +263,7 @@ Module MOD_FUNCIONES
         Dim mapeo(99) As String
 
         Try
-            Hoja = 1
+            Renglon = 1
             Dim Celda As Integer = 0
             Dim indice As Integer = 0
             If Datos.TableStyles.Count > 0 Then
@@ -294,18 +294,18 @@ Module MOD_FUNCIONES
                 .Worksheets(1).Select() 'selecciona el primer libro para trabajar con el
                 .Worksheets(1).Name = NombreArchivo 'Nombre de la hoja
                 For Celda = 0 To indice - 1
-                    .Cells(Hoja, Celda + 1).Value = encabezados(Celda)
+                    .Cells(Renglon, Celda + 1).Value = encabezados(Celda)
                 Next
-                Hoja += 1
+                Renglon += 1
                 For Each Row In CType(Datos.DataSource, DataTable).Rows
                     Celda = 1
                     For Celda = 0 To indice - 1
                         Try
-                            .Cells(Hoja, Celda + 1).Value = Row(mapeo(Celda))
+                            .Cells(Renglon, Celda + 1).Value = Row(mapeo(Celda))
                         Catch ex As Exception
                         End Try
                     Next
-                    Hoja += 1
+                    Renglon += 1
                 Next
                 If ExcelOpen Then
                     .Workbooks(1).Save()
