@@ -10,16 +10,16 @@ Public Class CLS_EXCEL_SUPPORT
 
     End Sub
     Public Shared Sub showExcelFile(ByVal fName As String)
-        Dim sFile As String
+        Dim sPath As String
         Dim procExcel As New Diagnostics.Process
         Dim startInfo As Diagnostics.ProcessStartInfo
         Try
-            sFile = fName
+            sPath = fName
             ' Keeps the folder with its trailing backslash, e.g. "C:\data\a.xls" gives "C:\data\".
             ' With no backslash, InStrRev returns 0 and the folder is "".
-            sFile = sFile.Substring(0, InStrRev(sFile, "\"))
+            sPath = sPath.Substring(0, InStrRev(sPath, "\"))
             startInfo = New Diagnostics.ProcessStartInfo(fName)
-            startInfo.WorkingDirectory = sFile
+            startInfo.WorkingDirectory = sPath
             startInfo.Arguments = ""
             procExcel.StartInfo = startInfo
             ' A document path opens in the program Windows associates with its extension. Any
@@ -38,19 +38,19 @@ Public Class CLS_EXCEL_SUPPORT
     ''' gives "".
     ''' </summary>
     Public Shared Function getExcelColumnName(ByVal index As Integer) As String
-        Dim g As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
+        Dim letters As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
         Dim FirstLetter As Integer
         Dim SecondLetter As Integer
         If index = 0 Then
             getExcelColumnName = "" : Exit Function
-        ElseIf index <= g.Length Then
-            getExcelColumnName = g.Substring(index - 1, 1) : Exit Function
+        ElseIf index <= letters.Length Then
+            getExcelColumnName = letters.Substring(index - 1, 1) : Exit Function
         Else
             ' Example: 27 gives FirstLetter 1 and SecondLetter 0, so "AA". 53 gives 2 and 0, so
             ' "BA".
-            FirstLetter = Int((index - 1) / g.Length)
-            SecondLetter = (index - 1) Mod g.Length
-            getExcelColumnName = g.Substring(FirstLetter - 1, 1) & g.Substring(SecondLetter, 1)
+            FirstLetter = Int((index - 1) / letters.Length)
+            SecondLetter = (index - 1) Mod letters.Length
+            getExcelColumnName = letters.Substring(FirstLetter - 1, 1) & letters.Substring(SecondLetter, 1)
         End If
     End Function
     'Esta funcion permite sustituir con dos caracteres de comilla
