@@ -48,7 +48,7 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
 
             Dim CREATE_STORED_PROCEDURE As String
             Dim CREDAT As String = ""
-            Dim IsNull As String
+            Dim Encabezado As String
             Dim Idx As String
             Dim IdxName As String
 
@@ -290,21 +290,21 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
                 End If
 
                 ' Actualizar valores
-                IsNull = "SET ANSI_NULLS ON" + vbCrLf
-                IsNull = IsNull + "GO" + vbCrLf
-                IsNull = IsNull + "SET ANSI_WARNINGS ON" + vbCrLf
-                IsNull = IsNull + "GO" + vbCrLf
+                Encabezado = "SET ANSI_NULLS ON" + vbCrLf
+                Encabezado = Encabezado + "GO" + vbCrLf
+                Encabezado = Encabezado + "SET ANSI_WARNINGS ON" + vbCrLf
+                Encabezado = Encabezado + "GO" + vbCrLf
 
                 ' Documentation comments
-                IsNull = "-- Author:		Ing. Ramiro Soto" + vbCrLf
-                IsNull = IsNull & "-- Create date: " & Now & vbCrLf
-                IsNull = IsNull & "-- Description:	Procedimiento de actualización de Books Virtuales" & vbCrLf
-                IsNull = IsNull & "-- Clase/Modulo: CLS_ACTUALIZABOOKVIRTUAL" & vbCrLf
-                IsNull = IsNull + "-- =============================================" + vbCrLf
+                Encabezado = "-- Author:		Ing. Ramiro Soto" + vbCrLf
+                Encabezado = Encabezado & "-- Create date: " & Now & vbCrLf
+                Encabezado = Encabezado & "-- Description:	Procedimiento de actualización de Books Virtuales" & vbCrLf
+                Encabezado = Encabezado & "-- Clase/Modulo: CLS_ACTUALIZABOOKVIRTUAL" & vbCrLf
+                Encabezado = Encabezado + "-- =============================================" + vbCrLf
 
                 ' The script starts only with comment lines, so CREATE/ALTER PROCEDURE stays the
                 ' first statement of the batch, as SQL Server requires.
-                strSQL = IsNull & CREATE_STORED_PROCEDURE
+                strSQL = Encabezado & CREATE_STORED_PROCEDURE
                 strSQL = strSQL & "@cve_bloq int, @folioAct int" + vbCrLf
                 strSQL = strSQL & "AS" + vbCrLf
                 strSQL = strSQL & "BEGIN" + vbCrLf
