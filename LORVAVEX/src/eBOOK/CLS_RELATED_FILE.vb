@@ -53,12 +53,12 @@ Public Class CLS_RELATED_FILE
             Dim DatosBloque As New DataTable("DatosBloque")
             ' Uses the shared daConfig, which must be set up first. This overwrites its select
             ' command.
-            CType(daConfig, CLS_SQL_DATA).DataAdapter.SelectCommand.CommandText = _
+            daConfig.DataAdapter.SelectCommand.CommandText = _
                 "SELECT * from dbFILESATTACH f where " & _
                 "f.programsec='dbCONF_BLOQ' and f.IDSEC = " & _
                 bookCode
             Dim TablaX As New DataTable("Datos")
-            CType(daConfig, CLS_SQL_DATA).DataAdapter.Fill(TablaX)
+            daConfig.DataAdapter.Fill(TablaX)
             If TablaX.Rows.Count > 0 Then
                 Dim fila As DataRow = TablaX.Rows(0)
                 fullPath_ = fila("FILENAME").ToString
