@@ -225,7 +225,7 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
                                         maxLength = CInt(drCOL("CHARACTER_MAXIMUM_LENGTH"))
                                         ' A length of -1 means MAX. For example, NVARCHAR 50 gives
                                         ' "DECLARE @X NVARCHAR(50)", and -1 gives "NVARCHAR(MAX)".
-                                        strDeclaraTemp = strDeclaraTemp & "DECLARE @" & drCOL("COLUMN_NAME").ToString.Trim & " " & dataType & "(" & IIf(maxLength = -1, "MAX", maxLength) & ")" & Chr(13) & Chr(10)
+                                        strDeclaraTemp = strDeclaraTemp & "DECLARE @" & drCOL("COLUMN_NAME").ToString.Trim & " " & dataType & "(" & IIf(maxLength = -1, "MAX", maxLength) & ")" & vbCrLf
                                         NewDocColList = NewDocColList + "RTRIM([" + drCOL("COLUMN_NAME").ToString.Trim + "])" + ","
                                         UpdateKeyColParameters = UpdateKeyColParameters + "[" + drCOL("COLUMN_NAME").ToString.Trim + "] = RTRIM(@" + drCOL("COLUMN_NAME").ToString.Trim + "),"
 
@@ -243,7 +243,7 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
                                     NewDocColParameters = NewDocColParameters + "[" + drCOL("COLUMN_NAME").ToString.Trim + "]" + ","
                                     maxLength = 0
                                     ' DECIMAL and NUMERIC keep the column's precision and scale, e.g. "DECIMAL(12,2)".
-                                    strDeclaraTemp = strDeclaraTemp & "DECLARE @" & drCOL("COLUMN_NAME").ToString.Trim & " " & dataType & IIf(UCase(dataType) = "DECIMAL" Or UCase(dataType) = "NUMERIC", "(" & drCOL("NUMERIC_PRECISION") & "," & drCOL("NUMERIC_SCALE") & ")", "") & Chr(13) & Chr(10)
+                                    strDeclaraTemp = strDeclaraTemp & "DECLARE @" & drCOL("COLUMN_NAME").ToString.Trim & " " & dataType & IIf(UCase(dataType) = "DECIMAL" Or UCase(dataType) = "NUMERIC", "(" & drCOL("NUMERIC_PRECISION") & "," & drCOL("NUMERIC_SCALE") & ")", "") & vbCrLf
                                     NewDocColList = NewDocColList + "[" + drCOL("COLUMN_NAME").ToString.Trim + "]" + ","
                                     UpdateKeyColParameters = UpdateKeyColParameters + "[" + drCOL("COLUMN_NAME").ToString.Trim + "] = @" + drCOL("COLUMN_NAME").ToString.Trim + ","
 

@@ -533,7 +533,7 @@ Partial Public Class frmExcelImportCommon
         If Char.IsControl(e.KeyChar) = False Then
             e.Handled = True
         Else
-            If e.KeyChar = ChrW(8) Then
+            If e.KeyChar = ControlChars.Back Then
                 e.Handled = True
             End If
         End If
@@ -659,7 +659,7 @@ Partial Public Class frmExcelImportCommon
         If Char.IsControl(e.KeyChar) = False Then
             e.Handled = True
         Else
-            If e.KeyChar = ChrW(8) Then
+            If e.KeyChar = ControlChars.Back Then
                 e.Handled = True
             End If
         End If
