@@ -48,7 +48,7 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
 
             Dim CREATE_STORED_PROCEDURE As String
             Dim CREDAT As String = ""
-            Dim IsNull As String
+            Dim Encabezado As String
             Dim Idx As String
             Dim IdxName As String
 
@@ -225,7 +225,7 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
                                         maxLength = CInt(drCOL("CHARACTER_MAXIMUM_LENGTH"))
                                         ' A length of -1 means MAX. For example, NVARCHAR 50 gives
                                         ' "DECLARE @X NVARCHAR(50)", and -1 gives "NVARCHAR(MAX)".
-                                        strDeclaraTemp = strDeclaraTemp & "DECLARE @" & drCOL("COLUMN_NAME").ToString.Trim & " " & dataType & "(" & IIf(maxLength = -1, "MAX", maxLength) & ")" & Chr(13) & Chr(10)
+                                        strDeclaraTemp = strDeclaraTemp & "DECLARE @" & drCOL("COLUMN_NAME").ToString.Trim & " " & dataType & "(" & IIf(maxLength = -1, "MAX", maxLength) & ")" & vbCrLf
                                         NewDocColList = NewDocColList + "RTRIM([" + drCOL("COLUMN_NAME").ToString.Trim + "])" + ","
                                         UpdateKeyColParameters = UpdateKeyColParameters + "[" + drCOL("COLUMN_NAME").ToString.Trim + "] = RTRIM(@" + drCOL("COLUMN_NAME").ToString.Trim + "),"
 
@@ -243,7 +243,7 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
                                     NewDocColParameters = NewDocColParameters + "[" + drCOL("COLUMN_NAME").ToString.Trim + "]" + ","
                                     maxLength = 0
                                     ' DECIMAL and NUMERIC keep the column's precision and scale, e.g. "DECIMAL(12,2)".
-                                    strDeclaraTemp = strDeclaraTemp & "DECLARE @" & drCOL("COLUMN_NAME").ToString.Trim & " " & dataType & IIf(UCase(dataType) = "DECIMAL" Or UCase(dataType) = "NUMERIC", "(" & drCOL("NUMERIC_PRECISION") & "," & drCOL("NUMERIC_SCALE") & ")", "") & Chr(13) & Chr(10)
+                                    strDeclaraTemp = strDeclaraTemp & "DECLARE @" & drCOL("COLUMN_NAME").ToString.Trim & " " & dataType & IIf(UCase(dataType) = "DECIMAL" Or UCase(dataType) = "NUMERIC", "(" & drCOL("NUMERIC_PRECISION") & "," & drCOL("NUMERIC_SCALE") & ")", "") & vbCrLf
                                     NewDocColList = NewDocColList + "[" + drCOL("COLUMN_NAME").ToString.Trim + "]" + ","
                                     UpdateKeyColParameters = UpdateKeyColParameters + "[" + drCOL("COLUMN_NAME").ToString.Trim + "] = @" + drCOL("COLUMN_NAME").ToString.Trim + ","
 
@@ -290,21 +290,21 @@ Public Class CLS_ACTUALIZABOOKVIRTUAL
                 End If
 
                 ' Actualizar valores
-                IsNull = "SET ANSI_NULLS ON" + vbCrLf
-                IsNull = IsNull + "GO" + vbCrLf
-                IsNull = IsNull + "SET ANSI_WARNINGS ON" + vbCrLf
-                IsNull = IsNull + "GO" + vbCrLf
+                Encabezado = "SET ANSI_NULLS ON" + vbCrLf
+                Encabezado = Encabezado + "GO" + vbCrLf
+                Encabezado = Encabezado + "SET ANSI_WARNINGS ON" + vbCrLf
+                Encabezado = Encabezado + "GO" + vbCrLf
 
                 ' Documentation comments
-                IsNull = "-- Author:		Ing. Ramiro Soto" + vbCrLf
-                IsNull = IsNull & "-- Create date: " & Now & vbCrLf
-                IsNull = IsNull & "-- Description:	Procedimiento de actualización de Books Virtuales" & vbCrLf
-                IsNull = IsNull & "-- Clase/Modulo: CLS_ACTUALIZABOOKVIRTUAL" & vbCrLf
-                IsNull = IsNull + "-- =============================================" + vbCrLf
+                Encabezado = "-- Author:		Ing. Ramiro Soto" + vbCrLf
+                Encabezado = Encabezado & "-- Create date: " & Now & vbCrLf
+                Encabezado = Encabezado & "-- Description:	Procedimiento de actualización de Books Virtuales" & vbCrLf
+                Encabezado = Encabezado & "-- Clase/Modulo: CLS_ACTUALIZABOOKVIRTUAL" & vbCrLf
+                Encabezado = Encabezado + "-- =============================================" + vbCrLf
 
                 ' The script starts only with comment lines, so CREATE/ALTER PROCEDURE stays the
                 ' first statement of the batch, as SQL Server requires.
-                strSQL = IsNull & CREATE_STORED_PROCEDURE
+                strSQL = Encabezado & CREATE_STORED_PROCEDURE
                 strSQL = strSQL & "@cve_bloq int, @folioAct int" + vbCrLf
                 strSQL = strSQL & "AS" + vbCrLf
                 strSQL = strSQL & "BEGIN" + vbCrLf

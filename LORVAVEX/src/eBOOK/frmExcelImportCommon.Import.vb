@@ -25,7 +25,7 @@ Partial Public Class frmExcelImportCommon
     ''' counters, registers the book, optionally attaches the file and saves the settings.
     ''' </summary>
     Private Sub generateBook()
-        Dim b As New CLS_PLANTILLA()
+        Dim plantilla As New CLS_PLANTILLA()
         Dim bloque As New CLS_BLOQUE()
         Dim cve_doc, cve_bloq As Integer
         Dim sql_enc, sql_det, sql_aux As String
@@ -45,10 +45,10 @@ Partial Public Class frmExcelImportCommon
         Dim batchLow, batchHig As Integer
         Dim FalloError As Integer = 0
         Dim FalloMostrado As Integer = 0
-        Dim preguntado As String = ""
+        Dim seleccionados As String = ""
         Dim arr() As String
 
-        Dim dummyDate As DateTime
+        Dim fecha As DateTime
 
         Try
             If txtBookName.Text.Trim.Length = 0 Then
@@ -63,10 +63,10 @@ Partial Public Class frmExcelImportCommon
             ' 1.
             For i = 1 To DataCount
                 If DataGrid1.IsSelected(i - 1) Then
-                    preguntado = preguntado & i - 1 & ","
+                    seleccionados = seleccionados & i - 1 & ","
                 End If
             Next
-            arr = preguntado.Split(",")
+            arr = seleccionados.Split(",")
 
             For i = 1 To arr.Length - 1
                 DataGrid1.Select(arr(i - 1))
@@ -74,8 +74,8 @@ Partial Public Class frmExcelImportCommon
             Cursor = Cursors.WaitCursor
 
             If Not (useConfObject) Then
-                b.DESC_DOC = txtTemplate.Text.Trim
-                cve_doc = b.insert()
+                plantilla.DESC_DOC = txtTemplate.Text.Trim
+                cve_doc = plantilla.insert()
                 If cve_doc <= 0 Then
                     MessageBox.Show("Ocurrio un error al tratar de importar el archivo (Insercion de Plantilla)", "Aviso")
                     Exit Sub
@@ -103,8 +103,7 @@ Partial Public Class frmExcelImportCommon
                 ' for columns marked "I", so the types must line up, in order, with ColumnCode.
                 ReDim tipoColumn(0 To cveColumn.Length - 1)
                 j = 0
-                Dim c = ConfObject.ColumnType.Length - 1
-                For i = 0 To c
+                For i = 0 To ConfObject.ColumnType.Length - 1
                     If ConfObject.IncludeColumn(i) = "I" Then
                         If ConfObject.ColumnType(i) = "T" Then tipoColumn(j) = "Texto"
                         If ConfObject.ColumnType(i) = "C" Then tipoColumn(j) = "Clave"
@@ -118,8 +117,7 @@ Partial Public Class frmExcelImportCommon
                 ' sql_det for each row.
                 enc_marcador = ""
                 Dim s As String
-                Dim rows = DataGrid2.DataSource.count
-                For i = 1 To rows
+                For i = 1 To DataGrid2.DataSource.count
                     If DataGrid2(i - 1, 1).ToString.Trim = "Incluir" Then
                         s = DataGrid2(i - 1, 2).ToString.Trim
                         enc_marcador &= "," & quoteColumnName(s)
@@ -200,16 +198,16 @@ Partial Public Class frmExcelImportCommon
                                         If Not IsNumeric(mes) Then dateError = True
                                         If Not IsNumeric(dia) Then dateError = True
                                         Try
-                                            dummyDate = New DateTime(ano, mes, dia)
+                                            fecha = New DateTime(ano, mes, dia)
                                         Catch ex As Exception
                                             dateError = True
                                         End Try
-                                        If IsNothing(dummyDate) Then dateError = True
+                                        If IsNothing(fecha) Then dateError = True
                                     End If
                                 End If
 
                                 If Not dateError Then
-                                    sql_det = sql_det & ",'" & Format(dummyDate, "MM/dd/yyyy") & "'"
+                                    sql_det = sql_det & ",'" & Format(fecha, "MM/dd/yyyy") & "'"
                                 Else
                                     sql_det = sql_det & ",null"
                                 End If
@@ -313,22 +311,22 @@ Partial Public Class frmExcelImportCommon
                 ' The whole file is read into memory and saved as an attachment linked to the book
                 ' through dbCONF_BLOQ and cve_bloq.
                 Dim fileInfo As New FileInfo(txtFileName.Text)
-                Dim aliasAttach As New CLS_FileAttachInfo()
-                aliasAttach.ProgramSec = "dbCONF_BLOQ"
-                aliasAttach.IdSec = cve_bloq
+                Dim attachInfo As New CLS_FileAttachInfo()
+                attachInfo.ProgramSec = "dbCONF_BLOQ"
+                attachInfo.IdSec = cve_bloq
                 Dim fs As New FileStream(fileInfo.FullName, FileMode.Open, FileAccess.Read)
-                aliasAttach.FileName = txtFileName.Text
-                aliasAttach.ContentType = fileInfo.Extension
-                aliasAttach.IdSec = cve_bloq
-                aliasAttach.ProgramSec = "dbCONF_BLOQ"
-                aliasAttach.AttachDate = Now
+                attachInfo.FileName = txtFileName.Text
+                attachInfo.ContentType = fileInfo.Extension
+                attachInfo.IdSec = cve_bloq
+                attachInfo.ProgramSec = "dbCONF_BLOQ"
+                attachInfo.AttachDate = Now
                 Dim fileBytes(fileInfo.Length - 1) As Byte
                 fs.Read(fileBytes, 0, fs.Length)
                 fs.Close()
-                aliasAttach.FileData = fileBytes
-                Dim AttachBuSnP As New CLS_FileAttach()
-                AttachBuSnP.ConnectionString = Configuracion.connectionString
-                AttachBuSnP.Save(aliasAttach)
+                attachInfo.FileData = fileBytes
+                Dim fileAttach As New CLS_FileAttach()
+                fileAttach.ConnectionString = Configuracion.connectionString
+                fileAttach.Save(attachInfo)
             End If
 
             ' For a new template, errors let the user keep the book or roll everything back. When
@@ -456,9 +454,8 @@ Partial Public Class frmExcelImportCommon
             ConfObject.WorkSheetName = lstSheet.Items(lstSheet.SelectedIndex).ToString
             ConfObject.ColumnCode = includedColumns
 
-            Dim cnt = DataGrid2.DataSource.Count
             Dim s As String
-            For campo = 1 To cnt
+            For campo = 1 To DataGrid2.DataSource.Count
                 If DataGrid2(campo - 1, 1).ToString = "Incluir" Then
                     vInclude(campo - 1) = "I"
                 Else
