@@ -164,7 +164,7 @@ Partial Public Class CTRL_Dashboard
             Dim ProcessObj As CLS_Process = New CLS_Process()
 
             ' The Tag is the CLS_ButtonInfo stored when LoadAdditionalProcess created the button.
-            Dim ProcessInfo As CLS_ButtonInfo = DirectCast(DirectCast(e.Item, BarButtonItem).Tag, CLS_ButtonInfo)
+            Dim ProcessInfo As CLS_ButtonInfo = DirectCast(e.Item.Tag, CLS_ButtonInfo)
 
             ProcessObj.ExecuteProcess(ProcessInfo, GetParametersValue(ProcessInfo))
         Catch ex As Exception
@@ -473,7 +473,7 @@ Partial Public Class CTRL_Dashboard
                             Case "A1", "A2"   'Los parametros de Minetra 
                                 ParamsResult.Add(strParam, strParam)
                             Case "&SESSIONID" 'Valor de sesión
-                                Dim sessionId = CInt(New CLS_SESS_VARS().getSessionId())
+                                Dim sessionId = New CLS_SESS_VARS().getSessionId()
                                 ParamsResult.Add(strParam, sessionId)
                             Case Else
                                 ' In each "key=value" piece the key is the text before the first
@@ -557,10 +557,10 @@ Partial Public Class CTRL_Dashboard
                         Dim ComponetName = dashboardItems(index - 1).ComponentName
                         Dim chartControl = CType(StandartDashboardViewer.GetUnderlyingControl(ComponetName), DevExpress.XtraCharts.ChartControl)
                         Dim diagram = CType(chartControl.Diagram, DevExpress.XtraCharts.XYDiagram)
-                        props.Add(ComponetName & "AxisXMinValue", Convert.ToDouble(CType(CType(chartControl.Diagram, DevExpress.XtraCharts.XYDiagram).AxisX.VisualRange, DevExpress.XtraCharts.Range).MinValue))
-                        props.Add(ComponetName & "AxisXMaxValue", Convert.ToDouble(CType(CType(chartControl.Diagram, DevExpress.XtraCharts.XYDiagram).AxisX.VisualRange, DevExpress.XtraCharts.Range).MaxValue))
-                        props.Add(ComponetName & "AxisYMinValue", Convert.ToDouble(CType(CType(chartControl.Diagram, DevExpress.XtraCharts.XYDiagram).AxisY.VisualRange, DevExpress.XtraCharts.Range).MinValue))
-                        props.Add(ComponetName & "AxisYMaxValue", Convert.ToDouble(CType(CType(chartControl.Diagram, DevExpress.XtraCharts.XYDiagram).AxisY.VisualRange, DevExpress.XtraCharts.Range).MaxValue))
+                        props.Add(ComponetName & "AxisXMinValue", Convert.ToDouble(diagram.AxisX.VisualRange.MinValue))
+                        props.Add(ComponetName & "AxisXMaxValue", Convert.ToDouble(diagram.AxisX.VisualRange.MaxValue))
+                        props.Add(ComponetName & "AxisYMinValue", Convert.ToDouble(diagram.AxisY.VisualRange.MinValue))
+                        props.Add(ComponetName & "AxisYMaxValue", Convert.ToDouble(diagram.AxisY.VisualRange.MaxValue))
                     End If
                 Next
             End If
