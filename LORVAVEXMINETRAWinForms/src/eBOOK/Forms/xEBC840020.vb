@@ -355,7 +355,7 @@ Public Class xEBC840020
             ' here, so the loaded relations survive.
             Me.PageTypeComboBoxEdit.SelectedIndex = .PageType
 
-            Me.RelationTypeComboBoxEdit.SelectedIndex = CType(.RelationType, CLS_IntegratorPage_Info.eRelationType)
+            Me.RelationTypeComboBoxEdit.SelectedIndex = .RelationType
 
             Me.ReportLookUpEdit.EditValue = .ReportKey
             Me.ImportExportExcelCheckEdit.EditValue = .ImportExportExcel
