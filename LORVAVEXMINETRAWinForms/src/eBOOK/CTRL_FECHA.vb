@@ -107,9 +107,8 @@ Namespace eBook
               End If
               ' This narrows txtField only after dtpField has copied its width, so dtpField keeps
               ' the full width.
-              Dim txt As ButtonEdit = txtField
               ''Dejar un espacio para el botón para el calendario drop down
-              txt.Width -= 20
+              txtField.Width -= 20
 
               ''Que el botón de comentario quede a la derecha
               PicComment.Location = New Point(dtpField.Location.X + dtpField.Width + 1, dtpField.Location.Y)
