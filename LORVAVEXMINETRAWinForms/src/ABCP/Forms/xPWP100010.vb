@@ -50,9 +50,8 @@ Public Class xPWP100010
                 listSelectedDomanis.Add(domainName)
             Next
 
-            Dim numOfRowSelected As Integer = 0
             ' Checked after the loop, which does nothing when no row is selected.
-            If rowsSelected.Count = numOfRowSelected Then
+            If rowsSelected.Count = 0 Then
                 MessageBox.Show($"Seleccione al menos un dominio{vbNewLine}para consultar los usuarios", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
