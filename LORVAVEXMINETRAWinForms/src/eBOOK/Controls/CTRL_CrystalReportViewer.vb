@@ -135,11 +135,11 @@ Public Class CTRL_CrystalReportViewer
 
         ' The viewer's toolbar is found as its first ToolStrip child. If none is found, the viewer
         ' is still shown but without the refresh and e-mail buttons.
-        Dim Viewer = (From x As Control In ReportViewer.Controls
+        Dim ToolStrips = (From x As Control In ReportViewer.Controls
                       Where x.GetType() Is GetType(ToolStrip)
                       Select x).ToList
-        If Viewer.Any Then
-            Dim Toolbar As ToolStrip = DirectCast(Viewer.First(), ToolStrip)
+        If ToolStrips.Any Then
+            Dim Toolbar As ToolStrip = DirectCast(ToolStrips.First(), ToolStrip)
 
             'Add Button
             Dim RefreshToolStripButton = New System.Windows.Forms.ToolStripButton("", DevExpress.Images.ImageResourceCache.Default.GetImage("images/scheduling/recurrence_16x16.png"), AddressOf Me.RefreshToolStripButton_Click)
