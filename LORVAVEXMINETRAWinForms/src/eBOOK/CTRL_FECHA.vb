@@ -1,5 +1,4 @@
 Imports DevExpress.Utils
-Imports DevExpress.XtraEditors
 
 Namespace eBook
   ' Control para Fecha y Hora
